@@ -10,67 +10,6 @@ Imports SchedLib
 Partial Public Class SchedHandler
     Inherits System.Windows.Forms.Form
 
-    Friend WithEvents aboutButton12 As System.Windows.Forms.Button
-    Friend WithEvents aboutButton11 As System.Windows.Forms.Button
-    Friend WithEvents aboutButton8 As System.Windows.Forms.Button
-    Friend WithEvents aboutButton4 As System.Windows.Forms.Button
-    Friend WithEvents aboutButton13 As System.Windows.Forms.Button
-    Friend WithEvents aboutButton14 As System.Windows.Forms.Button
-
-    Friend WithEvents aboutLabel33 As System.Windows.Forms.Label
-    Friend WithEvents aboutLabel32 As System.Windows.Forms.Label
-    Friend WithEvents aboutLabel31 As System.Windows.Forms.Label
-    Friend WithEvents aboutLabel1 As System.Windows.Forms.Label
-    Friend WithEvents aboutButton1 As System.Windows.Forms.Button
-    Friend WithEvents aboutButton2 As System.Windows.Forms.Button
-    Friend WithEvents aboutButton9 As System.Windows.Forms.Button
-    Friend WithEvents aboutButton10 As System.Windows.Forms.Button
-    Friend WithEvents aboutButton6 As System.Windows.Forms.Button
-    Friend WithEvents aboutButton7 As System.Windows.Forms.Button
-    Friend WithEvents aboutButton5 As System.Windows.Forms.Button
-    Friend WithEvents aboutButton3 As System.Windows.Forms.Button
-
-    Friend WithEvents aboutPanel1 As Panel
-    Friend WithEvents aboutTextBox1 As TextBox
-    Friend WithEvents about1Panel As Panel
-    Friend WithEvents aboutLabel26 As Label
-    Friend WithEvents register1Panel As Panel
-    Friend WithEvents emailTextBox As TextBox
-    Friend WithEvents nicknameTextBox As TextBox
-    Friend WithEvents registerLabel36 As Label
-    Friend WithEvents registerLabel37 As Label
-    Friend WithEvents registerButton As Button
-    Friend WithEvents registerPathTextBox As TextBox
-    Friend WithEvents registerLabel34 As Label
-    Friend WithEvents registerLabel41 As Label
-    Friend WithEvents tracingLevelNumeric As NumericUpDown
-    Friend WithEvents tracingLabel28 As Label
-    Friend WithEvents tracingImapTrafficCheckBox As CheckBox
-    Friend WithEvents tracingLabel35 As Label
-    Friend WithEvents schedulerExecuteMenuItem As MenuItem
-    Friend WithEvents scheduler3_1Panel As Panel
-    Friend WithEvents schedPlansListBox As ListBox
-    Friend WithEvents scheduler3Panel As Panel
-    Friend WithEvents scaleCheckPanel As Panel
-    Friend WithEvents testPowerTabPage As TabPage
-    Friend WithEvents testPowerPanel As Panel
-    Friend WithEvents test1Button As Button
-    Friend WithEvents test4Button As Button
-    Friend WithEvents test3Button As Button
-    Friend WithEvents test2Button As Button
-    Friend WithEvents clearLogButton As Button
-    Friend WithEvents test6Button As Button
-    Friend WithEvents test5Button As Button
-    Friend WithEvents test8Button As Button
-    Friend WithEvents test7Button As Button
-    Friend WithEvents sendEmailFromAccountComboBox As ComboBox
-    Friend WithEvents emailAccountLabel As Label
-    Friend WithEvents sendEmailLabel30 As Label
-    Friend WithEvents sendEmailLabel40 As Label
-    Friend WithEvents paymentIdTextBox As TextBox
-    Friend WithEvents paymentLabel39 As Label
-    Friend WithEvents paymentLabel42 As Label
-
     ''' <summary>
     ''' Blocks the calling thread until m_AutoLogUpdate turns false, so it belongs on a worker
     ''' thread. The display calls below marshal to the UI thread themselves. It runs once the loop
@@ -127,28 +66,28 @@ Partial Public Class SchedHandler
     ''' set.
     ''' </summary>
     Private Function SetDisplayText(ByVal [text] As String) As Integer
-        If GetTextBox43.InvokeRequired Then
+        If _logTextBox.InvokeRequired Then
             Dim d As New SetTextHandler(AddressOf SetDisplayText)
             Me.Invoke(d, New Object() {[text]})
         Else
-            GetTextBox43.Text = [text]
+            _logTextBox.Text = [text]
         End If
     End Function
 
     Private Function SetCaretPosition(ByVal [selectionstart] As Integer) As Integer
-        If GetTextBox43.InvokeRequired Then
+        If _logTextBox.InvokeRequired Then
             Dim d As New SetSelectionStartHandler(AddressOf ApplySelectionStart)
             Me.Invoke(d, New Object() {[selectionstart]})
         Else
-            GetTextBox43.SelectionStart = [selectionstart]
+            _logTextBox.SelectionStart = [selectionstart]
         End If
     End Function
     Private Function ScrollLogToEnd() As Integer
-        If GetTextBox43.InvokeRequired Then
+        If _logTextBox.InvokeRequired Then
             Dim d As New ScrollToCaretHandler(AddressOf ApplyScrollToCaret)
             Me.Invoke(d)
         Else
-            GetTextBox43.ScrollToCaret()
+            _logTextBox.ScrollToCaret()
         End If
     End Function
 

@@ -72,150 +72,150 @@ Partial Public Class SchedHandler
 
         ' These trace settings come from the main window. They are written into the collection so
         ' the Save below stores them together with the profile.
-        _pendingMessage = Me.GetTextBox18.Text
+        _pendingMessage = Me._logToFileNameTextBox.Text
         A01_Settings.TraceFileLocationBasic = _pendingMessage
 
-        A01_Settings.TraceLevel = Me.CBoxTraceLevel.Value
-        A01_Settings.TraceSoundActive = Me.GetCheckBox14.Checked
-        A01_Settings.TraceSoundNetActive = Me.GetCheckBox59.Checked
-        A01_Settings.TraceSoundImapTrafficActive = Me.GetCheckBox34.Checked
+        A01_Settings.TraceLevel = Me._tracingLevelNumeric.Value
+        A01_Settings.TraceSoundActive = Me._tracingBasicSoundCheckBox.Checked
+        A01_Settings.TraceSoundNetActive = Me._tracingBasicSoundNetCheckBox.Checked
+        A01_Settings.TraceSoundImapTrafficActive = Me._tracingImapTrafficCheckBox.Checked
 
         Dim ctl As New SettingsScheduler
         Dim Bi As AppSettingsScheduler = New AppSettingsScheduler
 
         ' "Alle" must be added first so it sits at index 0. The stored connection numbers depend
         ' on that offset.
-        ctl.ComboBoxExecuteNetworkConnection.Items.Add("Alle")
+        ctl._networkConnectionComboBox.Items.Add("Alle")
 
         Dim m_Destinations As List(Of String)
         Dim destination As String
 
         m_Destinations = GetAvailableDestinations()
         For Each destination In m_Destinations
-            ctl.ComboBoxExecuteNetworkConnection.Items.Add(destination)
+            ctl._networkConnectionComboBox.Items.Add(destination)
         Next
 
         If (pSchedulerName IsNot Nothing) Then
             If (A01_Settings.SettingsScheduler.ContainsKey(pSchedulerName)) Then
                 Ai = A01_Settings.SettingsScheduler.Item(pSchedulerName)
 
-                ctl.CheckBoxSchedulerService.Checked = Ai.SchedulerServiceActive
-                ctl.TextBoxSchedulerServiceName.Text = Ai.SchedulerServiceName
+                ctl._schedulerServiceActiveCheckBox.Checked = Ai.SchedulerServiceActive
+                ctl._schedulerServiceNameTextBox.Text = Ai.SchedulerServiceName
 
-                ctl.CheckBoxTimePlan.Checked = Ai.TimePlanActive
+                ctl._timePlanActiveCheckBox.Checked = Ai.TimePlanActive
                 For Each SplitString In Split(Ai.TimePlanList, vbNewLine)
                     If (Len("   " & SplitString) > 1) Then
-                        ctl.ListBoxTimePlanList.Items.Add(SplitString)
+                        ctl._timePlanCheckListBox.Items.Add(SplitString)
                     End If
                 Next
 
-                ctl.CheckBoxExecuteNetworkConnection.Checked = Ai.ExecuteNetworkConnectionActive
-                ctl.CheckBoxExecuteNetworkConnectionADV.Checked = Ai.ExecuteNetworkConnectionADV
-                ctl.TextBoxExecuteNetworkConnectionServer.Text = Ai.ExecuteNetworkConnectionServer
-                ctl.NumericUpDownExecuteNetworkConnectionServerPort.Value = Ai.ExecuteNetworkConnectionServerPort
-                ctl.CheckBoxExecuteNetworkConnectionServerPortSSL.Checked = Ai.ExecuteNetworkConnectionServerPortSSL
+                ctl._networkConnectionActiveCheckBox.Checked = Ai.ExecuteNetworkConnectionActive
+                ctl._networkConnectionActiveAdvCheckBox.Checked = Ai.ExecuteNetworkConnectionADV
+                ctl._networkConnectionServerTextBox.Text = Ai.ExecuteNetworkConnectionServer
+                ctl._networkConnectionServerPortUpDown.Value = Ai.ExecuteNetworkConnectionServerPort
+                ctl._networkConnectionServerPortSslCheckBox.Checked = Ai.ExecuteNetworkConnectionServerPortSSL
                 If Ai.ExecuteNetworkConnectionUseSpecific = True Then
                     ' The stored number is used directly as a combo index. It only lines up if the
                     ' available connections are listed in the same order as when it was saved.
-                    ctl.ComboBoxExecuteNetworkConnection.SelectedIndex = Ai.ExecuteNetworkConnection
+                    ctl._networkConnectionComboBox.SelectedIndex = Ai.ExecuteNetworkConnection
                 Else
-                    ctl.ComboBoxExecuteNetworkConnection.SelectedIndex = 0
+                    ctl._networkConnectionComboBox.SelectedIndex = 0
                 End If
-                ctl.CheckBoxExecuteNetworkConnectionStrict.Checked = Ai.ExecuteNetworkConnectionStrict
-                ctl.CheckBoxExecuteNetworkConnectionAlternative.Checked = Ai.ExecuteNetworkConnectionAlternative
-                ctl.GetCheckBox09.Checked = Ai.ExecuteNetworkConnectionRoaming
-                ctl.GetNumericUpDown04.Value = Ai.ExecuteNetworkConnectionRefresh
-                ctl.GetCheckBox03.Checked = Ai.ExecuteNetworkConnectionReset
-                ctl.CheckBoxExecuteNetworkConnectionRestart.Checked = Ai.ExecuteNetworkConnectionRestart
-                ctl.CheckBoxExecuteNetworkConnectionDoNotReset.Checked = Ai.ExecuteNetworkConnectionDoNotReset
+                ctl._networkConnectionSpecStrictCheckBox.Checked = Ai.ExecuteNetworkConnectionStrict
+                ctl._networkConnectionSpecAlternativeCheckBox.Checked = Ai.ExecuteNetworkConnectionAlternative
+                ctl._networkConnectionRoamingCheckBox.Checked = Ai.ExecuteNetworkConnectionRoaming
+                ctl._networkConnectionRefreshUpDown.Value = Ai.ExecuteNetworkConnectionRefresh
+                ctl._networkConnectionResetCheckBox.Checked = Ai.ExecuteNetworkConnectionReset
+                ctl._networkConnectionRestartCheckBox.Checked = Ai.ExecuteNetworkConnectionRestart
+                ctl._networkConnectionDoNotResetCheckBox.Checked = Ai.ExecuteNetworkConnectionDoNotReset
 
-                ctl.GetCheckBox53.Checked = Ai.ScanImapIdleActive
+                ctl._scanImapIdleActiveCheckBox.Checked = Ai.ScanImapIdleActive
                 For Each SplitString In Split(Ai.ScanImapIdleList, vbNewLine)
                     If (Len("   " & SplitString) > 1) Then
-                        ctl.GetListBox47.Items.Add(SplitString)
+                        ctl._scanImapIdleListBox.Items.Add(SplitString)
                     End If
                 Next
-                ctl.GetCheckBox36.Checked = Ai.ScanImapIdleEmailEXISTSReset
-                ctl.CheckBoxScanImapIdleFileExistActive.Checked = Ai.ScanImapIdleFileExistActive
-                ctl.TextBoxScanImapIdleFileExist.Text = Ai.ScanImapIdleFileExist
-                ctl.CheckBoxScanImapIdleFileNotExistActive.Checked = Ai.ScanImapIdleFileNotExistActive
-                ctl.TextBoxScanImapIdleFileNotExist.Text = Ai.ScanImapIdleFileNotExist
-                ctl.CheckBoxScanImapIdleApplRunning.Checked = Ai.ScanImapIdleApplRunningActive
-                ctl.TextBoxScanImapIdleApplRunning.Text = Ai.ScanImapIdleApplRunning
-                ctl.CheckBoxScanImapIdleApplNotRunning.Checked = Ai.ScanImapIdleApplNotRunningActive
-                ctl.TextBoxScanImapIdleApplNotRunning.Text = Ai.ScanImapIdleApplNotRunning
+                ctl._imapIdleEmailExistsResetCheckBox.Checked = Ai.ScanImapIdleEmailEXISTSReset
+                ctl._imapIdleFileExistActiveCheckBox.Checked = Ai.ScanImapIdleFileExistActive
+                ctl._imapIdleFileExistTextBox.Text = Ai.ScanImapIdleFileExist
+                ctl._imapIdleFileNotExistActiveCheckBox.Checked = Ai.ScanImapIdleFileNotExistActive
+                ctl._imapIdleFileNotExistTextBox.Text = Ai.ScanImapIdleFileNotExist
+                ctl._imapIdleApplRunningActiveCheckBox.Checked = Ai.ScanImapIdleApplRunningActive
+                ctl._imapIdleApplRunningTextBox.Text = Ai.ScanImapIdleApplRunning
+                ctl._imapIdleApplNotRunningActiveCheckBox.Checked = Ai.ScanImapIdleApplNotRunningActive
+                ctl._imapIdleApplNotRunningTextBox.Text = Ai.ScanImapIdleApplNotRunning
 
-                ctl.CheckBoxScanWheelTime.Checked = Ai.ScanWheelTimeActive
-                ctl.GetNumericUpDown16.Value = Ai.ScanWheelTime
-                ctl.GetCheckBox19.Checked = Ai.ScanFileExistActive
-                ctl.GetTextBox26.Text = Ai.ScanFileExist
-                ctl.GetCheckBox20.Checked = Ai.ScanFileNotExistActive
-                ctl.GetTextBox25.Text = Ai.ScanFileNotExist
-                ctl.GetCheckBox21.Checked = Ai.ScanApplRunningActive
-                ctl.GetTextBox24.Text = Ai.ScanApplRunning
-                ctl.GetCheckBox22.Checked = Ai.ScanApplNotRunningActive
-                ctl.GetTextBox23.Text = Ai.ScanApplNotRunning
+                ctl._scanWheelTimeActiveCheckBox.Checked = Ai.ScanWheelTimeActive
+                ctl._scanWheelTimeUpDown.Value = Ai.ScanWheelTime
+                ctl._scanFileExistActiveCheckBox.Checked = Ai.ScanFileExistActive
+                ctl._scanFileExistTextBox.Text = Ai.ScanFileExist
+                ctl._scanFileNotExistActiveCheckBox.Checked = Ai.ScanFileNotExistActive
+                ctl._scanFileNotExistTextBox.Text = Ai.ScanFileNotExist
+                ctl._scanApplRunningActiveCheckBox.Checked = Ai.ScanApplRunningActive
+                ctl._scanApplRunningTextBox.Text = Ai.ScanApplRunning
+                ctl._scanApplNotRunningActiveCheckBox.Checked = Ai.ScanApplNotRunningActive
+                ctl._scanApplNotRunningTextBox.Text = Ai.ScanApplNotRunning
 
-                ctl.CheckBoxExecutePollMailbox.Checked = Ai.ExecutePollMailboxActive
-                ctl.GetCheckBox59.Checked = Ai.ExecutePollMailboxWaitForAnswer
+                ctl._pollMailboxActiveCheckBox.Checked = Ai.ExecutePollMailboxActive
+                ctl._pollMailboxWaitForAnswerCheckBox.Checked = Ai.ExecutePollMailboxWaitForAnswer
 
                 For Each SplitString In Split(Ai.ExecutePollMailboxList, vbNewLine)
                     If (Len("   " & SplitString) > 1) Then
-                        ctl.GetListBox69.Items.Add(SplitString)
+                        ctl._executePollMailboxesListBox.Items.Add(SplitString)
                     End If
                 Next
 
-                ctl.ToggleCheckBox69.Checked = Ai.ExecuteCmdActive
-                ctl.EntryTextBox70.Text = Ai.ExecuteCmd
-                ctl.EntryTextBox66.Text = Ai.ExecuteCmdParameter
-                ctl.CheckBoxExecuteCreate.Checked = Ai.ExecuteCreateActive
-                ctl.TextBoxExecuteCreate.Text = Ai.ExecuteCreate
-                ctl.CheckBoxExecuteDelete.Checked = Ai.ExecuteDeleteActive
-                ctl.TextBoxExecuteDelete.Text = Ai.ExecuteDelete
-                ctl.ToggleCheckBox62.Checked = Ai.ExecuteKillActive
-                ctl.EntryTextBox63.Text = Ai.ExecuteKill
-                ctl.ToggleCheckBox58.Checked = Ai.ExecutePlaySoundActive
-                ctl.EntryTextBox59.Text = Ai.ExecutePlaySound
-                ctl.CheckBoxExecuteSwitch.Checked = Ai.ExecuteSwitchActive
-                ctl.ToggleCheckBox47.Checked = Ai.ExecuteSwitchRadioActive
-                ctl.OptionRadio44.Checked = Ai.ExecuteSwitchRadioOn
-                ctl.OptionRadio43.Checked = Ai.ExecuteSwitchRadioOff
-                ctl.OptionRadio42.Checked = Ai.ExecuteSwitchRadioToggle
-                ctl.ToggleCheckBox25.Checked = Ai.ExecuteSwitchGPRSActive
-                ctl.OptionRadio24.Checked = Ai.ExecuteSwitchGPRSOn
-                ctl.OptionRadio23.Checked = Ai.ExecuteSwitchGPRSOff
-                ctl.CheckBoxExecuteSwitchGPRSToggle.Checked = Ai.ExecuteSwitchGPRSToggle
-                ctl.ToggleCheckBox46.Checked = Ai.ExecuteSwitchWlanActive
-                ctl.CheckBoxExecuteSwitchWlanOn.Checked = Ai.ExecuteSwitchWlanOn
-                ctl.OptionRadio39.Checked = Ai.ExecuteSwitchWlanOff
-                ctl.OptionRadio38.Checked = Ai.ExecuteSwitchWlanToggle
-                ctl.ToggleCheckBox45.Checked = Ai.ExecuteSwitchBluetoothActive
-                ctl.OptionRadio36.Checked = Ai.ExecuteSwitchBluetoothOn
-                ctl.OptionRadio35.Checked = Ai.ExecuteSwitchBluetoothOff
-                ctl.OptionRadio34.Checked = Ai.ExecuteSwitchBluetoothToggle
+                ctl._cmdActiveCheckBox.Checked = Ai.ExecuteCmdActive
+                ctl._cmdTextBox.Text = Ai.ExecuteCmd
+                ctl._cmdParameterTextBox.Text = Ai.ExecuteCmdParameter
+                ctl._createActiveCheckBox.Checked = Ai.ExecuteCreateActive
+                ctl._createTextBox.Text = Ai.ExecuteCreate
+                ctl._deleteActiveCheckBox.Checked = Ai.ExecuteDeleteActive
+                ctl._deleteTextBox.Text = Ai.ExecuteDelete
+                ctl._killActiveCheckBox.Checked = Ai.ExecuteKillActive
+                ctl._killTextBox.Text = Ai.ExecuteKill
+                ctl._playSoundActiveCheckBox.Checked = Ai.ExecutePlaySoundActive
+                ctl._playSoundTextBox.Text = Ai.ExecutePlaySound
+                ctl._switchActiveCheckBox.Checked = Ai.ExecuteSwitchActive
+                ctl._switchRadioActiveCheckBox.Checked = Ai.ExecuteSwitchRadioActive
+                ctl._switchRadioOnRadioButton.Checked = Ai.ExecuteSwitchRadioOn
+                ctl._switchRadioOffRadioButton.Checked = Ai.ExecuteSwitchRadioOff
+                ctl._switchRadioToggleRadioButton.Checked = Ai.ExecuteSwitchRadioToggle
+                ctl._switchGprsActiveCheckBox.Checked = Ai.ExecuteSwitchGPRSActive
+                ctl._switchGprsOnRadioButton.Checked = Ai.ExecuteSwitchGPRSOn
+                ctl._switchGprsOffRadioButton.Checked = Ai.ExecuteSwitchGPRSOff
+                ctl._switchGprsToggleRadioButton.Checked = Ai.ExecuteSwitchGPRSToggle
+                ctl._switchWlanActiveCheckBox.Checked = Ai.ExecuteSwitchWlanActive
+                ctl._switchWlanOnRadioButton.Checked = Ai.ExecuteSwitchWlanOn
+                ctl._switchWlanOffRadioButton.Checked = Ai.ExecuteSwitchWlanOff
+                ctl._switchWlanToggleRadioButton.Checked = Ai.ExecuteSwitchWlanToggle
+                ctl._switchBluetoothActiveCheckBox.Checked = Ai.ExecuteSwitchBluetoothActive
+                ctl._switchBluetoothOnRadioButton.Checked = Ai.ExecuteSwitchBluetoothOn
+                ctl._switchBluetoothOffRadioButton.Checked = Ai.ExecuteSwitchBluetoothOff
+                ctl._switchBluetoothToggleRadioButton.Checked = Ai.ExecuteSwitchBluetoothToggle
 
-                ctl.ToggleCheckBox31.Checked = Ai.ExecuteSwitchBluetoothActiveAlt
-                ctl.OptionRadio30.Checked = Ai.ExecuteSwitchBluetoothOnAlt
-                ctl.CheckBoxExecuteSwitchBluetoothOffAlt.Checked = Ai.ExecuteSwitchBluetoothOffAlt
-                ctl.OptionRadio28.Checked = Ai.ExecuteSwitchBluetoothToggleAlt
+                ctl._switchBluetoothActiveAltCheckBox.Checked = Ai.ExecuteSwitchBluetoothActiveAlt
+                ctl._switchBluetoothOnAltRadioButton.Checked = Ai.ExecuteSwitchBluetoothOnAlt
+                ctl._switchBluetoothOffAltRadioButton.Checked = Ai.ExecuteSwitchBluetoothOffAlt
+                ctl._switchBluetoothToggleAltRadioButton.Checked = Ai.ExecuteSwitchBluetoothToggleAlt
 
                 ' Any active radio, GPRS, WLAN or Bluetooth toggle forces the master switch on,
                 ' whatever ExecuteSwitchActive held.
-                If ctl.ToggleCheckBox45.Checked = True Or _
-                ctl.ToggleCheckBox31.Checked = True Or _
-                ctl.ToggleCheckBox46.Checked = True Or _
-                ctl.ToggleCheckBox47.Checked = True Or _
-                ctl.ToggleCheckBox25.Checked = True Then
-                    ctl.CheckBoxExecuteSwitch.Checked = True
+                If ctl._switchBluetoothActiveCheckBox.Checked = True Or _
+                ctl._switchBluetoothActiveAltCheckBox.Checked = True Or _
+                ctl._switchWlanActiveCheckBox.Checked = True Or _
+                ctl._switchRadioActiveCheckBox.Checked = True Or _
+                ctl._switchGprsActiveCheckBox.Checked = True Then
+                    ctl._switchActiveCheckBox.Checked = True
                 End If
 
-                ctl.ToggleCheckBox18.Checked = Ai.ExecuteRegKeyGPRSActive
-                ctl.ToggleCheckBox14.Checked = Ai.ExecuteRegKeyGPRSAlwaysOn
-                ctl.NumericInput12.Value = Ai.ExecuteRegKeyGPRSIdleTime
-                ctl.GetCheckBox78.Checked = Ai.ExecutePowerWakeupActive
-                ctl.ToggleCheckBox9.Checked = Ai.ExecutePowerSleepActive
-                ctl.NumericInput6.Value = Ai.ExecutePowerSleepTime
-                ctl.CheckBoxExecutePowerSleepAlter.Checked = Ai.ExecutePowerSleepAlter
+                ctl._regKeyGprsActiveCheckBox.Checked = Ai.ExecuteRegKeyGPRSActive
+                ctl._regKeyGprsAlwaysOnCheckBox.Checked = Ai.ExecuteRegKeyGPRSAlwaysOn
+                ctl._regKeyGprsIdleTimeUpDown.Value = Ai.ExecuteRegKeyGPRSIdleTime
+                ctl._powerWakeupActiveCheckBox.Checked = Ai.ExecutePowerWakeupActive
+                ctl._powerSleepActiveCheckBox.Checked = Ai.ExecutePowerSleepActive
+                ctl._powerSleepTimeUpDown.Value = Ai.ExecutePowerSleepTime
+                ctl._powerSleepAlterCheckBox.Checked = Ai.ExecutePowerSleepAlter
 
             End If
 
@@ -224,7 +224,7 @@ Partial Public Class SchedHandler
         For Each [aS] In A01_Settings.SettingsMailbox.Values
             ' Only mailboxes with idle monitoring enabled are offered in this list.
             If [aS].MailboxActiveIdle Then
-                ctl.GetListBox40.Items.Add([aS].MailboxName)
+                ctl._mailboxesListBox.Items.Add([aS].MailboxName)
             End If
         Next
 
@@ -240,7 +240,7 @@ Partial Public Class SchedHandler
             xpEmailAccount = CType(ED.Current, EmailAccount)
             If (Len("   " & xpEmailAccount.Name) > 1) Then
                 xpAccountName = xpEmailAccount.Name
-                ctl.GetListBox63.Items.Add(xpAccountName)
+                ctl._pollMailboxesListBox.Items.Add(xpAccountName)
             End If
         End While
 
@@ -250,48 +250,48 @@ Partial Public Class SchedHandler
         Else
             ' The copy takes the new name but keeps every other loaded setting, and is saved
             ' without user confirmation.
-            ctl.TextBoxSchedulerServiceName.Text = pSchedulerNameNew
+            ctl._schedulerServiceNameTextBox.Text = pSchedulerNameNew
         End If
 
         Dim ComboBoxExecuteNetworkConnectionIndex As Integer
 
         If Not ctl.Pressed_Cancel_Scheduler Then
-            Bi.SchedulerServiceActive = ctl.CheckBoxSchedulerService.Checked
-            Bi.SchedulerServiceName = ctl.TextBoxSchedulerServiceName.Text
-            Bi.TimePlanActive = ctl.CheckBoxTimePlan.Checked
+            Bi.SchedulerServiceActive = ctl._schedulerServiceActiveCheckBox.Checked
+            Bi.SchedulerServiceName = ctl._schedulerServiceNameTextBox.Text
+            Bi.TimePlanActive = ctl._timePlanActiveCheckBox.Checked
 
             ' The time plan list is written only when the time plan is enabled. Otherwise the new
             ' profile keeps its default list and the old entries are dropped.
-            If ctl.CheckBoxTimePlan.Checked = True Then
+            If ctl._timePlanActiveCheckBox.Checked = True Then
                 Dim iTimeCount As Integer
                 Dim iTimeCount1 As Integer
 
-                iTimeCount = ctl.ListBoxTimePlanList.Items.Count
+                iTimeCount = ctl._timePlanCheckListBox.Items.Count
                 If iTimeCount > 0 Then
                     For iTimeCount1 = 0 To iTimeCount - 1 Step 1
                         ' Each entry ends with vbNewLine, the separator Split uses when the list
                         ' is loaded again.
-                        Bi.TimePlanList = Bi.TimePlanList & ctl.ListBoxTimePlanList.Items.Item(iTimeCount1) & vbNewLine
+                        Bi.TimePlanList = Bi.TimePlanList & ctl._timePlanCheckListBox.Items.Item(iTimeCount1) & vbNewLine
                     Next
                 End If
 
             End If
 
-            Bi.ExecuteNetworkConnectionActive = ctl.CheckBoxExecuteNetworkConnection.Checked
-            Bi.ExecuteNetworkConnectionADV = ctl.CheckBoxExecuteNetworkConnectionADV.Checked
+            Bi.ExecuteNetworkConnectionActive = ctl._networkConnectionActiveCheckBox.Checked
+            Bi.ExecuteNetworkConnectionADV = ctl._networkConnectionActiveAdvCheckBox.Checked
 
-            Bi.ExecuteNetworkConnectionServer = ctl.TextBoxExecuteNetworkConnectionServer.Text
-            Bi.ExecuteNetworkConnectionServerPort = ctl.NumericUpDownExecuteNetworkConnectionServerPort.Value
-            Bi.ExecuteNetworkConnectionServerPortSSL = ctl.CheckBoxExecuteNetworkConnectionServerPortSSL.Checked
+            Bi.ExecuteNetworkConnectionServer = ctl._networkConnectionServerTextBox.Text
+            Bi.ExecuteNetworkConnectionServerPort = ctl._networkConnectionServerPortUpDown.Value
+            Bi.ExecuteNetworkConnectionServerPortSSL = ctl._networkConnectionServerPortSslCheckBox.Checked
 
             Dim UseSpecific As Boolean
 
             UseSpecific = False
-            If ctl.ComboBoxExecuteNetworkConnection.SelectedIndex <> 0 And _
-                            ctl.ComboBoxExecuteNetworkConnection.SelectedIndex <> -1 Then
+            If ctl._networkConnectionComboBox.SelectedIndex <> 0 And _
+                            ctl._networkConnectionComboBox.SelectedIndex <> -1 Then
                 ' Index 0 is "Alle" and -1 means nothing is selected; both count as no specific
                 ' connection.
-                ComboBoxExecuteNetworkConnectionIndex = ctl.ComboBoxExecuteNetworkConnection.SelectedIndex - 1
+                ComboBoxExecuteNetworkConnectionIndex = ctl._networkConnectionComboBox.SelectedIndex - 1
                 UseSpecific = True
             End If
             If UseSpecific Then
@@ -304,103 +304,103 @@ Partial Public Class SchedHandler
                 Bi.ExecuteNetworkConnection = -1
             End If
 
-            Bi.ExecuteNetworkConnectionStrict = ctl.CheckBoxExecuteNetworkConnectionStrict.Checked
-            Bi.ExecuteNetworkConnectionAlternative = ctl.CheckBoxExecuteNetworkConnectionAlternative.Checked
-            Bi.ExecuteNetworkConnectionRoaming = ctl.GetCheckBox09.Checked
-            Bi.ExecuteNetworkConnectionRefresh = ctl.GetNumericUpDown04.Value
-            Bi.ExecuteNetworkConnectionReset = ctl.GetCheckBox03.Checked
-            Bi.ExecuteNetworkConnectionRestart = ctl.CheckBoxExecuteNetworkConnectionRestart.Checked
-            Bi.ExecuteNetworkConnectionDoNotReset = ctl.CheckBoxExecuteNetworkConnectionDoNotReset.Checked
+            Bi.ExecuteNetworkConnectionStrict = ctl._networkConnectionSpecStrictCheckBox.Checked
+            Bi.ExecuteNetworkConnectionAlternative = ctl._networkConnectionSpecAlternativeCheckBox.Checked
+            Bi.ExecuteNetworkConnectionRoaming = ctl._networkConnectionRoamingCheckBox.Checked
+            Bi.ExecuteNetworkConnectionRefresh = ctl._networkConnectionRefreshUpDown.Value
+            Bi.ExecuteNetworkConnectionReset = ctl._networkConnectionResetCheckBox.Checked
+            Bi.ExecuteNetworkConnectionRestart = ctl._networkConnectionRestartCheckBox.Checked
+            Bi.ExecuteNetworkConnectionDoNotReset = ctl._networkConnectionDoNotResetCheckBox.Checked
 
-            Bi.ScanImapIdleActive = ctl.GetCheckBox53.Checked
+            Bi.ScanImapIdleActive = ctl._scanImapIdleActiveCheckBox.Checked
             Dim iCount As Integer
             Dim iCount1 As Integer
             Dim oItem As String
 
-            iCount = ctl.GetListBox47.Items.Count
+            iCount = ctl._scanImapIdleListBox.Items.Count
             iCount1 = 0
             oItem = String.Empty
             While iCount1 < iCount
-                oItem = oItem & ctl.GetListBox47.Items.Item(iCount1) & vbNewLine
+                oItem = oItem & ctl._scanImapIdleListBox.Items.Item(iCount1) & vbNewLine
                 iCount1 = iCount1 + 1
             End While
             Bi.ScanImapIdleList = oItem
 
-            Bi.ScanImapIdleEmailEXISTSReset = ctl.GetCheckBox36.Checked
-            Bi.ScanImapIdleFileExistActive = ctl.CheckBoxScanImapIdleFileExistActive.Checked
-            Bi.ScanImapIdleFileExist = ctl.TextBoxScanImapIdleFileExist.Text
-            Bi.ScanImapIdleFileNotExistActive = ctl.CheckBoxScanImapIdleFileNotExistActive.Checked
-            Bi.ScanImapIdleFileNotExist = ctl.TextBoxScanImapIdleFileNotExist.Text
-            Bi.ScanImapIdleApplRunningActive = ctl.CheckBoxScanImapIdleApplRunning.Checked
-            Bi.ScanImapIdleApplRunning = ctl.TextBoxScanImapIdleApplRunning.Text
-            Bi.ScanImapIdleApplNotRunningActive = ctl.CheckBoxScanImapIdleApplNotRunning.Checked
-            Bi.ScanImapIdleApplNotRunning = ctl.TextBoxScanImapIdleApplNotRunning.Text
+            Bi.ScanImapIdleEmailEXISTSReset = ctl._imapIdleEmailExistsResetCheckBox.Checked
+            Bi.ScanImapIdleFileExistActive = ctl._imapIdleFileExistActiveCheckBox.Checked
+            Bi.ScanImapIdleFileExist = ctl._imapIdleFileExistTextBox.Text
+            Bi.ScanImapIdleFileNotExistActive = ctl._imapIdleFileNotExistActiveCheckBox.Checked
+            Bi.ScanImapIdleFileNotExist = ctl._imapIdleFileNotExistTextBox.Text
+            Bi.ScanImapIdleApplRunningActive = ctl._imapIdleApplRunningActiveCheckBox.Checked
+            Bi.ScanImapIdleApplRunning = ctl._imapIdleApplRunningTextBox.Text
+            Bi.ScanImapIdleApplNotRunningActive = ctl._imapIdleApplNotRunningActiveCheckBox.Checked
+            Bi.ScanImapIdleApplNotRunning = ctl._imapIdleApplNotRunningTextBox.Text
 
-            Bi.ScanWheelTimeActive = ctl.CheckBoxScanWheelTime.Checked
-            Bi.ScanWheelTime = ctl.GetNumericUpDown16.Value
-            Bi.ScanFileExistActive = ctl.GetCheckBox19.Checked
-            Bi.ScanFileExist = ctl.GetTextBox26.Text
-            Bi.ScanFileNotExistActive = ctl.GetCheckBox20.Checked
-            Bi.ScanFileNotExist = ctl.GetTextBox25.Text
-            Bi.ScanApplRunningActive = ctl.GetCheckBox21.Checked
-            Bi.ScanApplRunning = ctl.GetTextBox24.Text
-            Bi.ScanApplNotRunningActive = ctl.GetCheckBox22.Checked
-            Bi.ScanApplNotRunning = ctl.GetTextBox23.Text
+            Bi.ScanWheelTimeActive = ctl._scanWheelTimeActiveCheckBox.Checked
+            Bi.ScanWheelTime = ctl._scanWheelTimeUpDown.Value
+            Bi.ScanFileExistActive = ctl._scanFileExistActiveCheckBox.Checked
+            Bi.ScanFileExist = ctl._scanFileExistTextBox.Text
+            Bi.ScanFileNotExistActive = ctl._scanFileNotExistActiveCheckBox.Checked
+            Bi.ScanFileNotExist = ctl._scanFileNotExistTextBox.Text
+            Bi.ScanApplRunningActive = ctl._scanApplRunningActiveCheckBox.Checked
+            Bi.ScanApplRunning = ctl._scanApplRunningTextBox.Text
+            Bi.ScanApplNotRunningActive = ctl._scanApplNotRunningActiveCheckBox.Checked
+            Bi.ScanApplNotRunning = ctl._scanApplNotRunningTextBox.Text
 
-            Bi.ExecutePollMailboxActive = ctl.CheckBoxExecutePollMailbox.Checked
-            Bi.ExecutePollMailboxWaitForAnswer = ctl.GetCheckBox59.Checked
+            Bi.ExecutePollMailboxActive = ctl._pollMailboxActiveCheckBox.Checked
+            Bi.ExecutePollMailboxWaitForAnswer = ctl._pollMailboxWaitForAnswerCheckBox.Checked
 
-            iCount = ctl.GetListBox69.Items.Count
+            iCount = ctl._executePollMailboxesListBox.Items.Count
             iCount1 = 0
             oItem = String.Empty
             While iCount1 < iCount
-                oItem = oItem & ctl.GetListBox69.Items.Item(iCount1) & vbNewLine
+                oItem = oItem & ctl._executePollMailboxesListBox.Items.Item(iCount1) & vbNewLine
                 iCount1 = iCount1 + 1
             End While
             Bi.ExecutePollMailboxList = oItem
 
 
-            Bi.ExecuteCmdActive = ctl.ToggleCheckBox69.Checked
-            Bi.ExecuteCmd = ctl.EntryTextBox70.Text
-            Bi.ExecuteCmdParameter = ctl.EntryTextBox66.Text
-            Bi.ExecuteCreateActive = ctl.CheckBoxExecuteCreate.Checked
-            Bi.ExecuteCreate = ctl.TextBoxExecuteCreate.Text
-            Bi.ExecuteDeleteActive = ctl.CheckBoxExecuteDelete.Checked
-            Bi.ExecuteDelete = ctl.TextBoxExecuteDelete.Text
-            Bi.ExecuteKillActive = ctl.ToggleCheckBox62.Checked
-            Bi.ExecuteKill = ctl.EntryTextBox63.Text
-            Bi.ExecutePlaySoundActive = ctl.ToggleCheckBox58.Checked
-            Bi.ExecutePlaySound = ctl.EntryTextBox59.Text
-            Bi.ExecuteSwitchActive = ctl.CheckBoxExecuteSwitch.Checked
-            Bi.ExecuteSwitchRadioActive = ctl.ToggleCheckBox47.Checked
-            Bi.ExecuteSwitchRadioOn = ctl.OptionRadio44.Checked
-            Bi.ExecuteSwitchRadioOff = ctl.OptionRadio43.Checked
-            Bi.ExecuteSwitchRadioToggle = ctl.OptionRadio42.Checked
-            Bi.ExecuteSwitchGPRSActive = ctl.ToggleCheckBox25.Checked
-            Bi.ExecuteSwitchGPRSOn = ctl.OptionRadio24.Checked
-            Bi.ExecuteSwitchGPRSOff = ctl.OptionRadio23.Checked
-            Bi.ExecuteSwitchGPRSToggle = ctl.CheckBoxExecuteSwitchGPRSToggle.Checked
-            Bi.ExecuteSwitchWlanActive = ctl.ToggleCheckBox46.Checked
-            Bi.ExecuteSwitchWlanOn = ctl.CheckBoxExecuteSwitchWlanOn.Checked
-            Bi.ExecuteSwitchWlanOff = ctl.OptionRadio39.Checked
-            Bi.ExecuteSwitchWlanToggle = ctl.OptionRadio38.Checked
-            Bi.ExecuteSwitchBluetoothActive = ctl.ToggleCheckBox45.Checked
-            Bi.ExecuteSwitchBluetoothOn = ctl.OptionRadio36.Checked
-            Bi.ExecuteSwitchBluetoothOff = ctl.OptionRadio35.Checked
-            Bi.ExecuteSwitchBluetoothToggle = ctl.OptionRadio34.Checked
+            Bi.ExecuteCmdActive = ctl._cmdActiveCheckBox.Checked
+            Bi.ExecuteCmd = ctl._cmdTextBox.Text
+            Bi.ExecuteCmdParameter = ctl._cmdParameterTextBox.Text
+            Bi.ExecuteCreateActive = ctl._createActiveCheckBox.Checked
+            Bi.ExecuteCreate = ctl._createTextBox.Text
+            Bi.ExecuteDeleteActive = ctl._deleteActiveCheckBox.Checked
+            Bi.ExecuteDelete = ctl._deleteTextBox.Text
+            Bi.ExecuteKillActive = ctl._killActiveCheckBox.Checked
+            Bi.ExecuteKill = ctl._killTextBox.Text
+            Bi.ExecutePlaySoundActive = ctl._playSoundActiveCheckBox.Checked
+            Bi.ExecutePlaySound = ctl._playSoundTextBox.Text
+            Bi.ExecuteSwitchActive = ctl._switchActiveCheckBox.Checked
+            Bi.ExecuteSwitchRadioActive = ctl._switchRadioActiveCheckBox.Checked
+            Bi.ExecuteSwitchRadioOn = ctl._switchRadioOnRadioButton.Checked
+            Bi.ExecuteSwitchRadioOff = ctl._switchRadioOffRadioButton.Checked
+            Bi.ExecuteSwitchRadioToggle = ctl._switchRadioToggleRadioButton.Checked
+            Bi.ExecuteSwitchGPRSActive = ctl._switchGprsActiveCheckBox.Checked
+            Bi.ExecuteSwitchGPRSOn = ctl._switchGprsOnRadioButton.Checked
+            Bi.ExecuteSwitchGPRSOff = ctl._switchGprsOffRadioButton.Checked
+            Bi.ExecuteSwitchGPRSToggle = ctl._switchGprsToggleRadioButton.Checked
+            Bi.ExecuteSwitchWlanActive = ctl._switchWlanActiveCheckBox.Checked
+            Bi.ExecuteSwitchWlanOn = ctl._switchWlanOnRadioButton.Checked
+            Bi.ExecuteSwitchWlanOff = ctl._switchWlanOffRadioButton.Checked
+            Bi.ExecuteSwitchWlanToggle = ctl._switchWlanToggleRadioButton.Checked
+            Bi.ExecuteSwitchBluetoothActive = ctl._switchBluetoothActiveCheckBox.Checked
+            Bi.ExecuteSwitchBluetoothOn = ctl._switchBluetoothOnRadioButton.Checked
+            Bi.ExecuteSwitchBluetoothOff = ctl._switchBluetoothOffRadioButton.Checked
+            Bi.ExecuteSwitchBluetoothToggle = ctl._switchBluetoothToggleRadioButton.Checked
 
-            Bi.ExecuteSwitchBluetoothActiveAlt = ctl.ToggleCheckBox31.Checked
-            Bi.ExecuteSwitchBluetoothOnAlt = ctl.OptionRadio30.Checked
-            Bi.ExecuteSwitchBluetoothOffAlt = ctl.CheckBoxExecuteSwitchBluetoothOffAlt.Checked
-            Bi.ExecuteSwitchBluetoothToggleAlt = ctl.OptionRadio28.Checked
+            Bi.ExecuteSwitchBluetoothActiveAlt = ctl._switchBluetoothActiveAltCheckBox.Checked
+            Bi.ExecuteSwitchBluetoothOnAlt = ctl._switchBluetoothOnAltRadioButton.Checked
+            Bi.ExecuteSwitchBluetoothOffAlt = ctl._switchBluetoothOffAltRadioButton.Checked
+            Bi.ExecuteSwitchBluetoothToggleAlt = ctl._switchBluetoothToggleAltRadioButton.Checked
 
-            Bi.ExecuteRegKeyGPRSActive = ctl.ToggleCheckBox18.Checked
-            Bi.ExecuteRegKeyGPRSAlwaysOn = ctl.ToggleCheckBox14.Checked
-            Bi.ExecuteRegKeyGPRSIdleTime = ctl.NumericInput12.Value
-            Bi.ExecutePowerWakeupActive = ctl.GetCheckBox78.Checked
-            Bi.ExecutePowerSleepActive = ctl.ToggleCheckBox9.Checked
-            Bi.ExecutePowerSleepTime = ctl.NumericInput6.Value
-            Bi.ExecutePowerSleepAlter = ctl.CheckBoxExecutePowerSleepAlter.Checked
+            Bi.ExecuteRegKeyGPRSActive = ctl._regKeyGprsActiveCheckBox.Checked
+            Bi.ExecuteRegKeyGPRSAlwaysOn = ctl._regKeyGprsAlwaysOnCheckBox.Checked
+            Bi.ExecuteRegKeyGPRSIdleTime = ctl._regKeyGprsIdleTimeUpDown.Value
+            Bi.ExecutePowerWakeupActive = ctl._powerWakeupActiveCheckBox.Checked
+            Bi.ExecutePowerSleepActive = ctl._powerSleepActiveCheckBox.Checked
+            Bi.ExecutePowerSleepTime = ctl._powerSleepTimeUpDown.Value
+            Bi.ExecutePowerSleepAlter = ctl._powerSleepAlterCheckBox.Checked
 
 
             If Len("   " & pSchedulerName) > 1 Then

@@ -239,7 +239,7 @@ Partial Public Class SchedHandler
     ''' from the old instance to the new one. Assigning Nothing detaches them, so the old thread
     ''' object raises nothing into this form afterwards.
     ''' </summary>
-    Friend WithEvents _clientThread As ClientThread
+    Friend WithEvents _clientThread As SchedulerWorker
 
     ''' <summary>
     ''' This is kept apart from _stateLock. Code that ever takes both must take them in the same

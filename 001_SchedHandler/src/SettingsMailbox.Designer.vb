@@ -112,7 +112,7 @@ Partial Class SettingsMailbox
         Me.Label12.Location = New System.Drawing.Point(6, 159)
         Me.Label12.Name = "Label12"
         Me.Label12.Size = New System.Drawing.Size(100, 15)
-        Me.Label12.Text = "Use SSL:"
+        Me.Label12.Text = "Advanced:"
         '
         'TbPassword
         '
@@ -195,7 +195,7 @@ Partial Class SettingsMailbox
         Me.Label7.Location = New System.Drawing.Point(162, 137)
         Me.Label7.Name = "Label7"
         Me.Label7.Size = New System.Drawing.Size(44, 15)
-        Me.Label7.Text = "Port"
+        Me.Label7.Text = "SSL"
         Me.Label7.TextAlign = System.Drawing.ContentAlignment.TopRight
         '
         'Label4
@@ -212,7 +212,7 @@ Partial Class SettingsMailbox
         Me.Label3.Location = New System.Drawing.Point(6, 115)
         Me.Label3.Name = "Label3"
         Me.Label3.Size = New System.Drawing.Size(63, 20)
-        Me.Label3.Text = "Username:"
+        Me.Label3.Text = "Server:"
         '
         'Label2
         '
@@ -220,7 +220,7 @@ Partial Class SettingsMailbox
         Me.Label2.Location = New System.Drawing.Point(6, 93)
         Me.Label2.Name = "Label2"
         Me.Label2.Size = New System.Drawing.Size(60, 20)
-        Me.Label2.Text = "Boxname:"
+        Me.Label2.Text = "Password:"
         '
         'Label1
         '
@@ -228,7 +228,7 @@ Partial Class SettingsMailbox
         Me.Label1.Location = New System.Drawing.Point(6, 71)
         Me.Label1.Name = "Label1"
         Me.Label1.Size = New System.Drawing.Size(63, 20)
-        Me.Label1.Text = "Password:"
+        Me.Label1.Text = "Username:"
         '
         'Label6
         '
@@ -236,7 +236,7 @@ Partial Class SettingsMailbox
         Me.Label6.Location = New System.Drawing.Point(6, 49)
         Me.Label6.Name = "Label6"
         Me.Label6.Size = New System.Drawing.Size(63, 20)
-        Me.Label6.Text = "Server:"
+        Me.Label6.Text = "Boxname:"
         '
         'Label20
         '
@@ -361,7 +361,7 @@ Partial Class SettingsMailbox
         Me.Label14.Location = New System.Drawing.Point(6, 6)
         Me.Label14.Name = "Label14"
         Me.Label14.Size = New System.Drawing.Size(63, 20)
-        Me.Label14.Text = "Boxname:"
+        Me.Label14.Text = "Folder:"
         '
         'PImapIdle3
         '

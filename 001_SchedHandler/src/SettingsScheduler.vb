@@ -216,4 +216,57 @@ Partial Public Class SettingsScheduler
     ''' </summary>
     Public Pressed_Cancel_Scheduler As Boolean
 
+    Private Sub SettingsOk_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles _schedulerSettingsOkItem.Click
+        Pressed_Cancel_Scheduler = False
+        Me.Close()
+    End Sub
+
+    Private Sub SettingsCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles _schedulerSettingsCancelItem.Click
+        Pressed_Cancel_Scheduler = True
+        Me.Close()
+    End Sub
+
+    ''' <summary>
+    ''' Adds a time plan entry: start and end as hh:mm:ss, then Monday to Sunday each VALUETRUE or
+    ''' "0", then an empty last field, all joined by ITEM2SEP.
+    ''' </summary>
+    Friend Sub TimePlanAdd_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles _timePlanAddButton.Click
+        Dim lEntry As String = _timeplanTimeStartPicker.Value.ToString("HH:mm:ss") & SchedLib.ITEM2SEP & _
+                               _timeplanTimeEndPicker.Value.ToString("HH:mm:ss") & SchedLib.ITEM2SEP
+        For Each lDay As CheckBox In New CheckBox() {_timeplanMondayCheckBox, _timeplanTuesdayCheckBox, _timeplanWednesdayCheckBox, _
+                                                      _timeplanThursdayCheckBox, _timeplanFridayCheckBox, _timeplanSaturdayCheckBox, _timeplanSundayCheckBox}
+            lEntry &= If(lDay.Checked, SchedLib.VALUETRUE, "0") & SchedLib.ITEM2SEP
+        Next
+        _timePlanCheckListBox.Items.Add(lEntry)
+    End Sub
+
+    Private Sub TimePlanDelete_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles _deleteButton.Click
+        If _timePlanCheckListBox.SelectedIndex > -1 Then _timePlanCheckListBox.Items.RemoveAt(_timePlanCheckListBox.SelectedIndex)
+    End Sub
+
+    ''' <summary>
+    ''' Moves the chosen entry of one list box to the other.
+    ''' </summary>
+    Private Shared Sub MoveSelected(ByVal pFrom As ListBox, ByVal pTo As ListBox)
+        If pFrom.SelectedItem Is Nothing Then Exit Sub
+        pTo.Items.Add(pFrom.SelectedItem)
+        pFrom.Items.Remove(pFrom.SelectedItem)
+    End Sub
+
+    Private Sub ImapIdleAdd_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles _imapIdleAddButton.Click
+        MoveSelected(_mailboxesListBox, _scanImapIdleListBox)
+    End Sub
+
+    Private Sub ImapIdleRemove_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles _imapIdleRemoveButton.Click
+        MoveSelected(_scanImapIdleListBox, _mailboxesListBox)
+    End Sub
+
+    Private Sub PollAdd_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles _pollAddButton.Click
+        MoveSelected(_pollMailboxesListBox, _executePollMailboxesListBox)
+    End Sub
+
+    Private Sub PollRemove_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles _pollRemoveButton.Click
+        MoveSelected(_executePollMailboxesListBox, _pollMailboxesListBox)
+    End Sub
+
 End Class

@@ -7,7 +7,14 @@ Imports Microsoft.WindowsMobile.Status
 Imports System.Collections.Generic
 
 
-Module Win32
+Public Module Win32
+
+    ' Time plan entries: entries joined by ITEMSEP, fields by ITEM2SEP, "hh:mm:ss" parts by
+    ' ITEMSTIMESEP; a day that is switched on holds VALUETRUE.
+    Public Const ITEMSEP As String = vbNewLine
+    Public Const ITEM2SEP As String = ";"
+    Public Const ITEMSTIMESEP As String = ":"
+    Public Const VALUETRUE As String = "1"
 
     Public TraceActive As Boolean
     Public TraceSoundActive As Boolean

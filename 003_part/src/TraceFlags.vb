@@ -130,6 +130,113 @@ Friend Module TraceFlags
             m_Active = active
         End Sub
 
+        Public Event LogLine(ByVal pLine As String)
+
+        ' Mailbox counters handed to every Connect, so they carry over between sessions.
+        Private m_EXISTS As Integer
+        Private m_EXISTSDiff As Boolean
+        Private m_UIDNEXT As Integer
+
+        ''' <summary>
+        ''' Takes the profile and the mailbox and runs the push session on m_Thread while active.
+        ''' </summary>
+        Public Sub Start(ByVal pSchedSettings As AppSettingsScheduler, ByVal pMailSettings As AppSettingsMailbox)
+            m_SchedSettings = pSchedSettings
+            m_MailSettings = pMailSettings
+            m_EXISTSDiff = pSchedSettings.ScanImapIdleEmailEXISTSReset
+            m_Thread = New Thread(AddressOf Run)
+            m_Thread.IsBackground = True
+            m_Thread.Start()
+        End Sub
+
+        Public Sub [Stop]()
+            m_Active = False
+            If m_Thread IsNot Nothing Then m_Thread.Join()
+        End Sub
+
+        Public Overrides Function ToString() As String
+            Return m_SchedSettings.SchedulerServiceName & "/" & m_MailSettings.MailboxName
+        End Function
+
+        ''' <summary>
+        ''' Connects inside the profile's time plan, reconnects after a pause when a session ends,
+        ''' and waits outside the time plan until its next start.
+        ''' </summary>
+        Private Sub Run()
+            While m_Active
+                Dim lToNext As Long
+                Dim lHowLong As Long
+                If SchedLibClient.TimeCheckingValid(True, m_SchedSettings, Now(), lToNext, lHowLong) Then
+                    RaiseEvent LogLine("Session " & ToString() & " connecting")
+                    Try
+                        m_Client = New SchedLibClient(m_MailSettings.Server, m_MailSettings.Port, m_MailSettings.PortSSL, _
+                                                      m_MailSettings.RefreshSocketReset, m_MailSettings.RefreshSocketRead, _
+                                                      m_MailSettings.RefreshSocketReadPowersaving, m_MailSettings.RefreshSocketReadPowersavingAlter)
+                        m_Client.Connect(m_MailSettings.MailboxName, m_MailSettings.UserName, m_MailSettings.Password, m_MailSettings.MailboxFolder, _
+                                         m_EXISTS, m_EXISTSDiff, m_UIDNEXT, m_SchedSettings)
+                    Catch ex As Exception
+                        RaiseEvent LogLine("Session " & ToString() & " error: " & ex.Message)
+                    End Try
+                    m_Client = Nothing
+                    RaiseEvent LogLine("Session " & ToString() & " ended")
+                    Pause(10)
+                Else
+                    RaiseEvent LogLine("Session " & ToString() & " outside the time plan for " & lToNext & " s")
+                    Pause(lToNext)
+                End If
+            End While
+        End Sub
+
+        Private Sub Pause(ByVal pSeconds As Long)
+            Dim lUntil As DateTime = Now.AddSeconds(Math.Max(pSeconds, 1))
+            While m_Active And SchedLibClient.NETWORKCONNECTIONUP And Now < lUntil
+                Thread.Sleep(200)
+            End While
+        End Sub
+
+        ''' <summary>
+        ''' New mail: runs the plan and each action that the profile turns on.
+        ''' </summary>
+        Private Sub m_Client_ExecutePlan(ByVal pAppSettingsScheduler As AppSettingsScheduler) Handles m_Client.ExecutePlan
+            On Error GoTo ErrorHandler
+            RaiseEvent LogLine("ExecutePlan " & ToString())
+            SchedLibClient.ExecutePlanDoIt(pAppSettingsScheduler, 0)
+            With pAppSettingsScheduler
+                If .ExecuteCmdActive Then Process.Start(.ExecuteCmd, .ExecuteCmdParameter)
+                If .ExecuteCreateActive Then File.Create(.ExecuteCreate).Close()
+                If .ExecuteDeleteActive Then File.Delete(.ExecuteDelete)
+                If .ExecuteKillActive Then TaskCMD.KillTask(.ExecuteKill, False)
+                If .ExecutePlaySoundActive Then NativeFuncs.PlaySound(.ExecutePlaySound)
+                If .ExecuteSwitchActive And .ExecuteSwitchBluetoothActive Then
+                    Switching.Switch_BT(If(.ExecuteSwitchBluetoothOn, 1, If(.ExecuteSwitchBluetoothOff, 0, -1)))
+                End If
+                If .ExecuteSwitchActive And .ExecuteSwitchGPRSActive Then
+                    If .ExecuteSwitchGPRSOn Or (.ExecuteSwitchGPRSToggle And Not NativeFuncs.StatusRASConnections()) Then
+                        NativeFuncs.StartRASInternet()
+                    Else
+                        NativeFuncs.StopRASConnections()
+                    End If
+                End If
+                If .ExecutePollMailboxActive Then
+                    For Each lAccount As String In Split(.ExecutePollMailboxList, vbNewLine)
+                        If lAccount.Length > 0 Then NativeFuncs.MailSyncMessages(lAccount, 0)
+                    Next
+                End If
+                If .ExecutePowerSleepActive Then
+                    If .ExecutePowerSleepAlter Then
+                        Win32.NotifyPowerSleepandWakeupDoItAlt(m_MailSettings.MailboxName)
+                    Else
+                        Win32.NotifyPowerSleepandWakeupDoIt(m_MailSettings.MailboxName, .ExecutePowerSleepTime)
+                    End If
+                End If
+            End With
+            RaiseEvent LogLine("ExecutePlan " & ToString() & " done")
+            Exit Sub
+ErrorHandler:
+            RaiseEvent LogLine("ExecutePlan " & ToString() & " error: " & Err.Description)
+            Resume Next
+        End Sub
+
     End Class
 
 End Module
