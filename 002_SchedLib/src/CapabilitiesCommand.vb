@@ -21,7 +21,7 @@ Public Class CapabilitiesCommand
                                                 ) As Boolean
         '[6.1.1]
         'Capability command response is '* CAPABILITY' followed by capabilities
-        If pLine.Contains("CAPABILITY") = True And pLine.Contains("* CAPABILITY ") = False Then
+        If pLine.Contains("CAPABILITY") = True And pLine.Contains("* CAPABILITY ") = True Then
             'the server must list IDLE among its capabilities
             If pLine.Contains("IDLE") Then
                 m_AcceptableAuthProvided = True 'found it!

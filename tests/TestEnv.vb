@@ -1,0 +1,39 @@
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+''' <summary>
+''' What the test command sets up: the Dovecot of tests/dovecot and a fresh settings folder.
+''' </summary>
+Public Module TestEnv
+    Public ReadOnly Host As String = If(Environment.GetEnvironmentVariable("IMAP_HOST"), "localhost")
+    Public Const PlainPort As Integer = 10143
+    Public Const SslPort As Integer = 10993
+
+    ''' <summary>
+    ''' Delivers one message to user1's "INBOX/" with doveadm.
+    ''' </summary>
+    Public Sub Deliver()
+        Dim lInfo As New ProcessStartInfo("doveadm", "-c " & Environment.GetEnvironmentVariable("DOVECOT_CONF") & " save -u user1 -m INBOX/")
+        lInfo.UseShellExecute = False
+        lInfo.RedirectStandardInput = True
+        Using lProcess As Process = Process.Start(lInfo)
+            lProcess.StandardInput.Write("From: a@b" & vbCrLf & "Subject: t" & vbCrLf & vbCrLf & "x" & vbCrLf)
+            lProcess.StandardInput.Close()
+            lProcess.WaitForExit()
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' Starts with no settings file.
+    ''' </summary>
+    Public Sub ClearSettings()
+        File.Delete(AppSettingsCollection.SettingsFile())
+    End Sub
+
+    Public Function WaitFor(ByVal pCondition As Func(Of Boolean), ByVal pSeconds As Integer) As Boolean
+        Dim lUntil As DateTime = Now.AddSeconds(pSeconds)
+        While Not pCondition() And Now < lUntil
+            Thread.Sleep(100)
+        End While
+        Return pCondition()
+    End Function
+End Module
