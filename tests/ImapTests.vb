@@ -13,6 +13,8 @@ Public Class ImapTests
         Dim lClient As New SchedLibClient(Host, If(pSsl, SslPort, PlainPort), pSsl, 1800, 420, False, False)
         AddHandler lClient.ExecutePlan, Sub(p) Interlocked.Increment(m_Plans)
         SchedLibClient.NETWORKCONNECTIONUP = True
+        SchedLibClient.NETWORKCONNECTIONUP_CHANGED = False
+        IdleWatch.Arm()
         Dim lThread As New Thread(Sub()
                                       Dim lExists As Integer = Integer.MaxValue
                                       Dim lDiff As Boolean = False
@@ -20,7 +22,7 @@ Public Class ImapTests
                                       lClient.Connect("box", "user1", "secret1", "INBOX", lExists, lDiff, lUidNext, pProfile)
                                   End Sub)
         lThread.Start()
-        Thread.Sleep(4000)
+        Assert.True(IdleWatch.WaitForIdling(30))
         Deliver()
         Return lThread
     End Function

@@ -37,3 +37,32 @@ Public Module TestEnv
         Return pCondition()
     End Function
 End Module
+
+''' <summary>
+''' Watches the client's trace for the server's answer to IDLE.
+''' </summary>
+Public Class IdleWatch
+    Inherits TraceListener
+
+    Private Shared ReadOnly m_Idling As New AutoResetEvent(False)
+
+    Shared Sub New()
+        Trace.Listeners.Add(New IdleWatch)
+    End Sub
+
+    Public Shared Sub Arm()
+        m_Idling.Reset()
+    End Sub
+
+    Public Shared Function WaitForIdling(ByVal pSeconds As Integer) As Boolean
+        Return m_Idling.WaitOne(pSeconds * 1000)
+    End Function
+
+    Public Overrides Sub Write(ByVal pMessage As String)
+        If pMessage.Contains("data:+ idling") Then m_Idling.Set()
+    End Sub
+
+    Public Overrides Sub WriteLine(ByVal pMessage As String)
+        Write(pMessage)
+    End Sub
+End Class

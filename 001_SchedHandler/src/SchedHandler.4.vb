@@ -104,7 +104,7 @@ Partial Public Class SchedHandler
 
                 ctl._timePlanActiveCheckBox.Checked = Ai.TimePlanActive
                 For Each SplitString In Split(Ai.TimePlanList, vbNewLine)
-                    If (Len("   " & SplitString) > 1) Then
+                    If (Len(" " & SplitString) > 1) Then
                         ctl._timePlanCheckListBox.Items.Add(SplitString)
                     End If
                 Next
@@ -131,7 +131,7 @@ Partial Public Class SchedHandler
 
                 ctl._scanImapIdleActiveCheckBox.Checked = Ai.ScanImapIdleActive
                 For Each SplitString In Split(Ai.ScanImapIdleList, vbNewLine)
-                    If (Len("   " & SplitString) > 1) Then
+                    If (Len(" " & SplitString) > 1) Then
                         ctl._scanImapIdleListBox.Items.Add(SplitString)
                     End If
                 Next
@@ -160,7 +160,7 @@ Partial Public Class SchedHandler
                 ctl._pollMailboxWaitForAnswerCheckBox.Checked = Ai.ExecutePollMailboxWaitForAnswer
 
                 For Each SplitString In Split(Ai.ExecutePollMailboxList, vbNewLine)
-                    If (Len("   " & SplitString) > 1) Then
+                    If (Len(" " & SplitString) > 1) Then
                         ctl._executePollMailboxesListBox.Items.Add(SplitString)
                     End If
                 Next

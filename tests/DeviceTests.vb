@@ -1,0 +1,59 @@
+''' <summary>
+''' The device and network calls of SchedLib, answered by the stand-ins of stubs/.
+''' </summary>
+Public Class DeviceTests
+
+    <Fact>
+    Public Sub SearchTaskFindsAndKillTaskEndsAStartedProcess()
+        Dim lExe As String = Path.Combine(Path.GetTempPath(), "schedtask")
+        File.Copy("/bin/sleep", lExe, True)
+        Using lProcess As Process = Process.Start(lExe, "60")
+            Thread.Sleep(500)
+            Assert.Equal(1, TaskCMD.SearchTask("schedtask"))
+            Assert.Equal(1, TaskCMD.KillTask("schedtask", True))
+            Assert.True(lProcess.WaitForExit(5000))
+            Assert.Equal(0, TaskCMD.SearchTask("schedtask"))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ConnectionsAreThisMachinesInterfaces()
+        Assert.Contains("lo", ConnectionsEnumerator.GetAvailableConnections())
+    End Sub
+
+    <Fact>
+    Public Sub BluetoothSwitchesOnOffAndToggles()
+        Dim lMode As Switching.RadioMode
+        Assert.True(Switching.Switch_BT(1))
+        Switching.BthGetMode(lMode)
+        Assert.Equal(Switching.RadioMode.Discoverable, lMode)
+        Assert.True(Switching.Switch_BT(-1))
+        Switching.BthGetMode(lMode)
+        Assert.Equal(Switching.RadioMode.RadioOff, lMode)
+    End Sub
+
+    <Fact>
+    Public Sub PhoneIdsComeFromTheLineDevice()
+        Dim lImsi As String = Nothing, lImei As String = Nothing
+        Tapi.GetPhoneInfo(lImsi, lImei)
+        Assert.NotEmpty(lImsi)
+        Assert.Equal(CLng(lImei), TapiFunc.TapiModInfo())
+    End Sub
+
+    <Fact>
+    Public Sub PulseWithNoWaiterIsKeptForTheNextWaitOnly()
+        Dim lEvent As IntPtr = Win32.CreateEvent(0, 0, 0, "DeviceTests.pulse")
+        Win32.PulseEvent(lEvent)
+        Assert.Equal(0, Win32.WaitForSingleObject(lEvent, 1000))
+        Assert.Equal(&H102, Win32.WaitForSingleObject(lEvent, 200))
+        Win32.CloseHandle(lEvent)
+    End Sub
+
+    <Fact>
+    Public Sub NotifyWaitingReturnsWhenTheTimedNotificationFires()
+        Dim lStart As DateTime = Now
+        Win32.NotifyWaiting("DeviceTests.notify", 1)
+        Assert.InRange((Now - lStart).TotalSeconds, 9, 20)
+    End Sub
+
+End Class

@@ -1,0 +1,126 @@
+''' <summary>
+''' The main window and its dialogs under Xvfb; nothing here opens a modal dialog or a MsgBox.
+''' </summary>
+Public Class WindowTests
+
+    Private Shared Function SavedProfile(ByVal pName As String) As AppSettingsScheduler
+        Return New AppSettingsScheduler With {.SchedulerServiceName = pName, .SchedulerServiceActive = True, .ExecuteNetworkConnection = -1,
+            .TimePlanActive = True, .TimePlanList = "08:00:00;18:00:00;1;1;1;1;1;0;0;" & vbNewLine,
+            .ScanImapIdleActive = True, .ScanImapIdleList = "box" & vbNewLine, .ExecutePollMailboxList = "",
+            .ExecuteCreateActive = True, .ExecuteCreate = "/tmp/created", .ExecuteNetworkConnectionServerPort = 993}
+    End Function
+
+    <Fact>
+    Public Sub WindowOpensWithItsTabsAndListsTheStoredSettings()
+        ClearSettings()
+        Dim lSettings As New AppSettingsCollection
+        lSettings.SettingsScheduler("Work") = SavedProfile("Work")
+        lSettings.SettingsMailbox("box") = New AppSettingsMailbox With {.MailboxName = "box"}
+        lSettings.TraceLevel = 3
+        lSettings.Save()
+        Using lForm As New Global.SchedHandler.SchedHandler
+            lForm.Show()
+            Assert.Equal(4, lForm._mainTabControl.TabPages.Count)
+            Assert.Contains("Work", lForm._schedPlansListBox.Items.Cast(Of String))
+            Assert.Contains("box", lForm._mailboxesListBox.Items.Cast(Of String))
+            Assert.Equal(3D, lForm._tracingLevelNumeric.Value)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub MailboxAppliedInTheDialogIsSavedWithItsFields()
+        ClearSettings()
+        Using lForm As New Global.SchedHandler.SchedHandler, lDialog As New Global.SchedHandler.SettingsMailbox
+            lDialog.TbBoxName.Text = "work"
+            lDialog.TbUserName.Text = "user1"
+            lDialog.TbServer.Text = "mail.example"
+            lDialog.NudPort.Value = 10143
+            lDialog.ChkSsl.Checked = False
+            lDialog.TbBoxFolder.Text = "INBOX"
+            lForm.StoreSettingsMailbox(lDialog, Nothing)
+            Assert.Contains("work", lForm._mailboxesListBox.Items.Cast(Of String))
+        End Using
+        Dim lStored As AppSettingsMailbox = New AppSettingsCollection().SettingsMailbox("work")
+        Assert.Equal("user1", lStored.UserName)
+        Assert.Equal("mail.example", lStored.Server)
+        Assert.Equal(10143, lStored.Port)
+        Assert.False(lStored.PortSSL)
+        Assert.Equal("INBOX", lStored.MailboxFolder)
+    End Sub
+
+    <Fact>
+    Public Sub CopiedProfileKeepsTheSourceFieldsAndTheTraceSettings()
+        ClearSettings()
+        Dim lSettings As New AppSettingsCollection
+        lSettings.SettingsScheduler("Work") = SavedProfile("Work")
+        lSettings.Save()
+        Using lForm As New Global.SchedHandler.SchedHandler
+            lForm._tracingLevelNumeric.Value = 5
+            lForm._tracingImapTrafficCheckBox.Checked = True
+            lForm.GatherSettingsScheduler("Work", "Work copy", True)
+        End Using
+        Dim lRead As New AppSettingsCollection
+        Dim lCopy As AppSettingsScheduler = lRead.SettingsScheduler("Work copy")
+        Dim lSource As AppSettingsScheduler = SavedProfile("Work")
+        Assert.True(lRead.SettingsScheduler.ContainsKey("Work"))
+        Assert.Equal(lSource.TimePlanList, lCopy.TimePlanList)
+        Assert.Equal(lSource.ScanImapIdleList, lCopy.ScanImapIdleList)
+        Assert.True(lCopy.ExecuteCreateActive)
+        Assert.Equal(lSource.ExecuteCreate, lCopy.ExecuteCreate)
+        Assert.Equal(993, lCopy.ExecuteNetworkConnectionServerPort)
+        Assert.Equal(5, lRead.TraceLevel)
+        Assert.True(lRead.TraceSoundImapTrafficActive)
+    End Sub
+
+    <Fact>
+    Public Sub TimePlanEntryFromTheDialogIsReadByTheTimeCheck()
+        Dim lNext, lLeft As Long
+        Using lDialog As New Global.SchedHandler.SettingsScheduler
+            lDialog._timeplanTimeStartPicker.Value = New DateTime(2026, 1, 1, 8, 0, 0)
+            lDialog._timeplanTimeEndPicker.Value = New DateTime(2026, 1, 1, 18, 0, 0)
+            lDialog._timeplanWednesdayCheckBox.Checked = True
+            lDialog.TimePlanAdd_Click(Nothing, EventArgs.Empty)
+            Dim lProfile As New AppSettingsScheduler With {.TimePlanActive = True, .TimePlanList = lDialog._timePlanCheckListBox.Items(0)}
+            Assert.True(SchedLibClient.TimeCheckingValid(True, lProfile, New DateTime(2026, 12, 16, 12, 0, 0), lNext, lLeft))
+            Assert.False(SchedLibClient.TimeCheckingValid(True, lProfile, New DateTime(2026, 12, 17, 12, 0, 0), lNext, lLeft))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub LoggedLineReachesTheLogBox()
+        Using lForm As New Global.SchedHandler.SchedHandler
+            lForm.AddLog("hello log")
+            lForm._logUpdateCheckBox.Checked = True
+            Assert.True(WaitFor(Function() lForm._logTextBox.Text.Contains("hello log"), 10))
+            lForm._logUpdateCheckBox.Checked = False
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub StartRunsTheProfileActionOnNewMailAndStopEndsTheSession()
+        ClearSettings()
+        Dim lCreated As String = Path.Combine(Path.GetTempPath(), "schedhandler-created")
+        File.Delete(lCreated)
+        Dim lSettings As New AppSettingsCollection
+        Dim lProfile As AppSettingsScheduler = SavedProfile("Work")
+        lProfile.TimePlanActive = False
+        lProfile.ExecuteCreate = lCreated
+        lSettings.SettingsScheduler("Work") = lProfile
+        lSettings.SettingsMailbox("box") = New AppSettingsMailbox With {.MailboxName = "box", .Server = Host, .Port = PlainPort, .PortSSL = False,
+            .UserName = "user1", .Password = "secret1", .MailboxFolder = "INBOX", .RefreshSocketReadPowersaving = False}
+        lSettings.Save()
+        Using lForm As New Global.SchedHandler.SchedHandler
+            IdleWatch.Arm()
+            lForm.StartService()
+            ' The first session may run the plan for the mail already in the box.
+            Assert.True(IdleWatch.WaitForIdling(30))
+            File.Delete(lCreated)
+            Deliver()
+            Assert.True(WaitFor(Function() File.Exists(lCreated), 20))
+            lForm.StopService()
+            Assert.Contains(lForm.m_Log, Function(l) l.Contains("Stop: Work/box"))
+        End Using
+        Assert.False(SchedLibClient.NETWORKCONNECTIONUP)
+    End Sub
+
+End Class
