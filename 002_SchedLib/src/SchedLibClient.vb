@@ -887,6 +887,7 @@ Public Class SchedLibClient
                             ByRef pMailboxEmailEXISTSDiff As Boolean, ByRef pMailboxEmailUIDNEXT As Integer, _
                             ByVal pAppSettingsScheduler As AppSettingsScheduler)
         ' A continuation line ("+ ") raises an exception, which makes Connect log out.
+        ' The one awaited continuation, the server's answer to IDLE, goes to the IdleCommand.
         If pLine.StartsWith("+ ") = True And Not m_Commands.Exists(Function(lCmd) TypeOf lCmd Is IdleCommand) Then
             Trace.WriteLine("SchedLibClient:ProcessLine: IDLE, Line cut:" + pLine)
             Throw New Exception("SchedLibClient:ProcessLine: IDLE, no proxy support")
