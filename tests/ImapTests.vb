@@ -3,15 +3,16 @@
 ''' </summary>
 Public Class ImapTests
 
-    Private m_Plans As Integer
+    ' Plans raised by the plain (0) and the SSL (1) session.
+    Private ReadOnly m_Plans(1) As Integer
 
     ''' <summary>
-    ''' Runs Connect on its own thread, delivers one message once the session idles and returns the
-    ''' thread. High counters make the mail already in the box count as seen.
+    ''' Runs Connect on its own thread and returns the thread once the session idles. High counters
+    ''' make the mail already in the box count as seen.
     ''' </summary>
-    Private Function StartSession(ByVal pSsl As Boolean, ByVal pProfile As AppSettingsScheduler) As Thread
-        Dim lClient As New SchedLibClient(Host, If(pSsl, SslPort, PlainPort), pSsl, 1800, 420, False, False)
-        AddHandler lClient.ExecutePlan, Sub(p) Interlocked.Increment(m_Plans)
+    Private Function StartSession(ByVal pSsl As Boolean, ByVal pProfile As AppSettingsScheduler, Optional ByVal pPowerSaving As Boolean = False) As Thread
+        Dim lClient As New SchedLibClient(Host, If(pSsl, SslPort, PlainPort), pSsl, 1800, 420, pPowerSaving, False)
+        AddHandler lClient.ExecutePlan, Sub(p) Interlocked.Increment(m_Plans(If(pSsl, 1, 0)))
         SchedLibClient.NETWORKCONNECTIONUP = True
         SchedLibClient.NETWORKCONNECTIONUP_CHANGED = False
         IdleWatch.Arm()
@@ -19,34 +20,39 @@ Public Class ImapTests
                                       Dim lExists As Integer = Integer.MaxValue
                                       Dim lDiff As Boolean = False
                                       Dim lUidNext As Integer = 1000000
-                                      lClient.Connect("box", "user1", "secret1", "INBOX", lExists, lDiff, lUidNext, pProfile)
+                                      lClient.Connect(If(pSsl, "boxssl", "box"), "user1", "secret1", "INBOX", lExists, lDiff, lUidNext, pProfile)
                                   End Sub)
         lThread.Start()
         Assert.True(IdleWatch.WaitForIdling(30))
-        Deliver()
         Return lThread
     End Function
 
-    <Theory>
-    <InlineData(False)>
-    <InlineData(True)>
-    Public Sub NewMailWhileIdlingRaisesThePlanOnce(ByVal pSsl As Boolean)
-        Dim lThread As Thread = StartSession(pSsl, New AppSettingsScheduler)
-        Assert.True(WaitFor(Function() m_Plans > 0, 20))
+    <Fact>
+    Public Sub TwoPowerSavingSessionsAtOnceEachRaiseThePlanOnce()
+        If CType(SchedLibClient.nativeWaitHandlePowerHeartbeatWaiting, IntPtr) = IntPtr.Zero Then
+            SchedLibClient.nativeWaitHandlePowerHeartbeatWaiting = Win32.CreateEvent(0, 0, 0, "PowerHeartbeatWaiting")
+        End If
+        Dim lPlain As Thread = StartSession(False, New AppSettingsScheduler, True)
+        Dim lSsl As Thread = StartSession(True, New AppSettingsScheduler, True)
+        Thread.Sleep(20000)
+        Deliver()
+        Assert.True(WaitFor(Function() m_Plans(0) > 0 And m_Plans(1) > 0, 20))
         Thread.Sleep(2000)
         SchedLibClient.NETWORKCONNECTIONUP = False
-        Assert.True(lThread.Join(20000))
-        Assert.Equal(1, m_Plans)
+        Assert.True(lPlain.Join(20000))
+        Assert.True(lSsl.Join(20000))
+        Assert.Equal({1, 1}, m_Plans)
     End Sub
 
     <Fact>
     Public Sub FailingFileConditionVetoesThePlanAndAsksForAReconnect()
         Dim lProfile As New AppSettingsScheduler With {.ScanImapIdleFileExistActive = True, .ScanImapIdleFileExist = "/nonexistent/file"}
         Dim lThread As Thread = StartSession(False, lProfile)
+        Deliver()
         Assert.True(WaitFor(Function() SchedLibClient.NETWORKCONNECTIONUP_CHANGED, 20))
         SchedLibClient.NETWORKCONNECTIONUP = False
         Assert.True(lThread.Join(20000))
-        Assert.Equal(0, m_Plans)
+        Assert.Equal(0, m_Plans(0))
     End Sub
 
     <Fact>

@@ -105,6 +105,10 @@ Public Class WindowTests
         Dim lProfile As AppSettingsScheduler = SavedProfile("Work")
         lProfile.TimePlanActive = False
         lProfile.ExecuteCreate = lCreated
+        lProfile.ExecuteCmdActive = True
+        lProfile.ExecuteCmd = "true"
+        lProfile.ExecuteKillActive = True
+        lProfile.ExecuteKill = "schedhandler-none"
         lSettings.SettingsScheduler("Work") = lProfile
         lSettings.SettingsMailbox("box") = New AppSettingsMailbox With {.MailboxName = "box", .Server = Host, .Port = PlainPort, .PortSSL = False,
             .UserName = "user1", .Password = "secret1", .MailboxFolder = "INBOX", .RefreshSocketReadPowersaving = False}
@@ -112,11 +116,14 @@ Public Class WindowTests
         Using lForm As New Global.SchedHandler.SchedHandler
             IdleWatch.Arm()
             lForm.StartService()
-            ' The first session may run the plan for the mail already in the box.
+            ' The mail already in the box runs nothing.
             Assert.True(IdleWatch.WaitForIdling(30))
-            File.Delete(lCreated)
+            Thread.Sleep(1000)
+            Assert.False(File.Exists(lCreated))
             Deliver()
-            Assert.True(WaitFor(Function() File.Exists(lCreated), 20))
+            Assert.True(WaitFor(Function() lForm.m_Log.Any(Function(l) l.Contains("ExecutePlan Work/box done")), 20))
+            Assert.True(File.Exists(lCreated))
+            Assert.DoesNotContain(lForm.m_Log, Function(l) l.Contains("error"))
             lForm.StopService()
             Assert.Contains(lForm.m_Log, Function(l) l.Contains("Stop: Work/box"))
         End Using

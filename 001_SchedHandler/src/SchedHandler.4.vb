@@ -403,7 +403,7 @@ Partial Public Class SchedHandler
             Bi.ExecutePowerSleepAlter = ctl._powerSleepAlterCheckBox.Checked
 
 
-            If Len("   " & pSchedulerName) > 1 Then
+            If Len(" " & pSchedulerName) > 1 Then
                 ' When editing, the old entry is removed first, so a renamed profile does not
                 ' leave its old name behind. When copying, the source entry stays and the copy is
                 ' added under the new name.

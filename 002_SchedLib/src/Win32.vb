@@ -51,6 +51,7 @@ Public Module Win32
     Private PowerDownSleepGlobal As Boolean
     Private PowerHeartbeatThread As Thread = Nothing
     Private ReadPumpThread As Thread = Nothing
+    Private ReadOnly PowerHeartbeatLock As New Object
     Private nativeWaitHandleReadSocketGlobal As IntPtr = IntPtr.Zero
     Private PowerSleepWakeupThread As Thread = Nothing
     Private ReadPumpSleepThread As Thread = Nothing
@@ -462,32 +463,35 @@ Public Module Win32
         ' The thread branch returns at once after registering the wake time; the other branch
         ' blocks the caller until the heartbeat event is signalled.
         If CreateThread = True Then
-            'DeviceWait thread monitors the application state
-            Try
-                ' Pulsing the heartbeat event releases a previous PowerHeartbeatWaiting thread
-                ' blocked on it, so Join can return. On the first call the thread is Nothing and
-                ' the exception is ignored.
-                PulseEvent(SchedLibClient.nativeWaitHandlePowerHeartbeatWaiting)
-                PowerHeartbeatThread.Join()
-            Catch ex As Exception
-            End Try
+            ' One session at a time swaps the shared threads; two at once crash Mono's Join.
+            SyncLock PowerHeartbeatLock
+                'DeviceWait thread monitors the application state
+                Try
+                    ' Pulsing the heartbeat event releases a previous PowerHeartbeatWaiting thread
+                    ' blocked on it, so Join can return. On the first call the thread is Nothing and
+                    ' the exception is ignored.
+                    PulseEvent(SchedLibClient.nativeWaitHandlePowerHeartbeatWaiting)
+                    PowerHeartbeatThread.Join()
+                Catch ex As Exception
+                End Try
 
-            PowerHeartbeatThread = Nothing
-            PowerHeartbeatThread = New Threading.Thread(AddressOf PowerHeartbeatWaiting)
-            PowerHeartbeatThread.Start()
-            Try
-                ' Waits for the previous state check to end before starting a new one; Nothing on
-                ' the first call raises and is ignored.
-                ReadPumpThread.Join()
-            Catch ex As Exception
-            End Try
+                PowerHeartbeatThread = Nothing
+                PowerHeartbeatThread = New Threading.Thread(AddressOf PowerHeartbeatWaiting)
+                PowerHeartbeatThread.Start()
+                Try
+                    ' Waits for the previous state check to end before starting a new one; Nothing on
+                    ' the first call raises and is ignored.
+                    ReadPumpThread.Join()
+                Catch ex As Exception
+                End Try
 
-            ReadPumpThread = Nothing
-            ReadPumpThread = New Threading.Thread(AddressOf PowerSleepWakeupTimeCheck)
-            ReadPumpThread.Start()
-            ' Registered only after both threads start; PowerSleepWakeupTimeCheck sleeps one
-            ' second before reading state, which leaves this call time to run before any suspend.
-            CeRunAppAtTime(notificationAppName, t)
+                ReadPumpThread = Nothing
+                ReadPumpThread = New Threading.Thread(AddressOf PowerSleepWakeupTimeCheck)
+                ReadPumpThread.Start()
+                ' Registered only after both threads start; PowerSleepWakeupTimeCheck sleeps one
+                ' second before reading state, which leaves this call time to run before any suspend.
+                CeRunAppAtTime(notificationAppName, t)
+            End SyncLock
         Else
             Trace.WriteLine("SchedLib-Debug: NotifyPowerHeartbeatWaiting:  2 Debug: 850 After Else ")
             CeRunAppAtTime(notificationAppName, t)

@@ -132,10 +132,11 @@ Friend Module TraceFlags
 
         Public Event LogLine(ByVal pLine As String)
 
-        ' Mailbox counters handed to every Connect, so they carry over between sessions.
-        Private m_EXISTS As Integer
+        ' Mailbox counters handed to every Connect, so they carry over between sessions. They
+        ' start high, so the first session takes the mail already in the box as seen.
+        Private m_EXISTS As Integer = Integer.MaxValue
         Private m_EXISTSDiff As Boolean
-        Private m_UIDNEXT As Integer
+        Private m_UIDNEXT As Integer = Integer.MaxValue
 
         ''' <summary>
         ''' Takes the profile and the mailbox and runs the push session on m_Thread while active.
