@@ -45,6 +45,7 @@ Public Class IdleWatch
     Inherits TraceListener
 
     Private Shared ReadOnly m_Idling As New AutoResetEvent(False)
+    Private Shared m_Count As Integer
 
     Shared Sub New()
         Trace.Listeners.Add(New IdleWatch)
@@ -52,14 +53,27 @@ Public Class IdleWatch
 
     Public Shared Sub Arm()
         m_Idling.Reset()
+        m_Count = 0
     End Sub
+
+    ''' <summary>
+    ''' How many IDLE answers came since Arm.
+    ''' </summary>
+    Public Shared ReadOnly Property Count As Integer
+        Get
+            Return m_Count
+        End Get
+    End Property
 
     Public Shared Function WaitForIdling(ByVal pSeconds As Integer) As Boolean
         Return m_Idling.WaitOne(pSeconds * 1000)
     End Function
 
     Public Overrides Sub Write(ByVal pMessage As String)
-        If pMessage.Contains("data:+ idling") Then m_Idling.Set()
+        If pMessage.Contains("data:+ idling") Then
+            Interlocked.Increment(m_Count)
+            m_Idling.Set()
+        End If
     End Sub
 
     Public Overrides Sub WriteLine(ByVal pMessage As String)

@@ -110,22 +110,27 @@ Public Class WindowTests
         lProfile.ExecuteKillActive = True
         lProfile.ExecuteKill = "schedhandler-none"
         lSettings.SettingsScheduler("Work") = lProfile
+        lProfile.ScanImapIdleList = "box" & vbNewLine & "box2" & vbNewLine
         lSettings.SettingsMailbox("box") = New AppSettingsMailbox With {.MailboxName = "box", .Server = Host, .Port = PlainPort, .PortSSL = False,
+            .UserName = "user1", .Password = "secret1", .MailboxFolder = "INBOX", .RefreshSocketReadPowersaving = False}
+        lSettings.SettingsMailbox("box2") = New AppSettingsMailbox With {.MailboxName = "box2", .Server = Host, .Port = SslPort, .PortSSL = True,
             .UserName = "user1", .Password = "secret1", .MailboxFolder = "INBOX", .RefreshSocketReadPowersaving = False}
         lSettings.Save()
         Using lForm As New Global.SchedHandler.SchedHandler
             IdleWatch.Arm()
             lForm.StartService()
             ' The mail already in the box runs nothing.
-            Assert.True(IdleWatch.WaitForIdling(30))
+            Assert.True(WaitFor(Function() IdleWatch.Count >= 2, 30))
             Thread.Sleep(1000)
             Assert.False(File.Exists(lCreated))
             Deliver()
-            Assert.True(WaitFor(Function() lForm.m_Log.Any(Function(l) l.Contains("ExecutePlan Work/box done")), 20))
+            Assert.True(WaitFor(Function() lForm.m_Log.Where(Function(l) l.Contains(" done")).Count() = 2, 20))
             Assert.True(File.Exists(lCreated))
             Assert.DoesNotContain(lForm.m_Log, Function(l) l.Contains("error"))
             lForm.StopService()
-            Assert.Contains(lForm.m_Log, Function(l) l.Contains("Stop: Work/box"))
+            Assert.Contains(lForm.m_Log, Function(l) l.Contains("Stop: Work/box2"))
+            ' Each session connected once; the Stop of one did not make the other reconnect.
+            Assert.Equal(2, lForm.m_Log.Where(Function(l) l.Contains("connecting")).Count())
         End Using
         Assert.False(SchedLibClient.NETWORKCONNECTIONUP)
     End Sub

@@ -190,7 +190,7 @@ Friend Module TraceFlags
 
         Private Sub Pause(ByVal pSeconds As Long)
             Dim lUntil As DateTime = Now.AddSeconds(Math.Max(pSeconds, 1))
-            While m_Active And SchedLibClient.NETWORKCONNECTIONUP And Now < lUntil
+            While m_Active And Now < lUntil
                 Thread.Sleep(200)
             End While
         End Sub
