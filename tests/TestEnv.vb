@@ -44,7 +44,6 @@ End Module
 Public Class IdleWatch
     Inherits TraceListener
 
-    Private Shared ReadOnly m_Idling As New AutoResetEvent(False)
     Private Shared m_Count As Integer
 
     Shared Sub New()
@@ -52,28 +51,18 @@ Public Class IdleWatch
     End Sub
 
     Public Shared Sub Arm()
-        m_Idling.Reset()
         m_Count = 0
     End Sub
 
     ''' <summary>
-    ''' How many IDLE answers came since Arm.
+    ''' Waits until pCount IDLE answers came since Arm.
     ''' </summary>
-    Public Shared ReadOnly Property Count As Integer
-        Get
-            Return m_Count
-        End Get
-    End Property
-
-    Public Shared Function WaitForIdling(ByVal pSeconds As Integer) As Boolean
-        Return m_Idling.WaitOne(pSeconds * 1000)
+    Public Shared Function WaitForIdling(ByVal pSeconds As Integer, Optional ByVal pCount As Integer = 1) As Boolean
+        Return WaitFor(Function() m_Count >= pCount, pSeconds)
     End Function
 
     Public Overrides Sub Write(ByVal pMessage As String)
-        If pMessage.Contains("data:+ idling") Then
-            Interlocked.Increment(m_Count)
-            m_Idling.Set()
-        End If
+        If pMessage.Contains("data:+ idling") Then Interlocked.Increment(m_Count)
     End Sub
 
     Public Overrides Sub WriteLine(ByVal pMessage As String)

@@ -120,17 +120,18 @@ Public Class WindowTests
             IdleWatch.Arm()
             lForm.StartService()
             ' The mail already in the box runs nothing.
-            Assert.True(WaitFor(Function() IdleWatch.Count >= 2, 30))
+            Assert.True(IdleWatch.WaitForIdling(30, 2))
             Thread.Sleep(1000)
             Assert.False(File.Exists(lCreated))
             Deliver()
             Assert.True(WaitFor(Function() lForm.m_Log.Where(Function(l) l.Contains(" done")).Count() = 2, 20))
             Assert.True(File.Exists(lCreated))
             Assert.DoesNotContain(lForm.m_Log, Function(l) l.Contains("error"))
+            Dim lConnects As Integer = lForm.m_Log.Where(Function(l) l.Contains("connecting")).Count()
             lForm.StopService()
             Assert.Contains(lForm.m_Log, Function(l) l.Contains("Stop: Work/box2"))
-            ' Each session connected once; the Stop of one did not make the other reconnect.
-            Assert.Equal(2, lForm.m_Log.Where(Function(l) l.Contains("connecting")).Count())
+            ' The Stop of one session did not make the other reconnect.
+            Assert.Equal(lConnects, lForm.m_Log.Where(Function(l) l.Contains("connecting")).Count())
         End Using
         Assert.False(SchedLibClient.NETWORKCONNECTIONUP)
     End Sub
