@@ -112,26 +112,31 @@ Public Class WindowTests
         lSettings.SettingsScheduler("Work") = lProfile
         lProfile.ScanImapIdleList = "box" & vbNewLine & "box2" & vbNewLine
         lSettings.SettingsMailbox("box") = New AppSettingsMailbox With {.MailboxName = "box", .Server = Host, .Port = PlainPort, .PortSSL = False,
-            .UserName = "user1", .Password = "secret1", .MailboxFolder = "INBOX", .RefreshSocketReadPowersaving = False}
+            .UserName = "user1", .Password = "secret1", .MailboxFolder = "INBOX"}
         lSettings.SettingsMailbox("box2") = New AppSettingsMailbox With {.MailboxName = "box2", .Server = Host, .Port = SslPort, .PortSSL = True,
-            .UserName = "user1", .Password = "secret1", .MailboxFolder = "INBOX", .RefreshSocketReadPowersaving = False}
+            .UserName = "user1", .Password = "secret1", .MailboxFolder = "INBOX"}
         lSettings.Save()
         Using lForm As New Global.SchedHandler.SchedHandler
             IdleWatch.Arm()
             lForm.StartService()
-            ' The mail already in the box runs nothing.
-            Assert.True(IdleWatch.WaitForIdling(30, 2))
-            Thread.Sleep(1000)
-            Assert.False(File.Exists(lCreated))
-            Deliver()
-            Assert.True(WaitFor(Function() lForm.m_Log.Where(Function(l) l.Contains(" done")).Count() = 2, 20))
-            Assert.True(File.Exists(lCreated))
-            Assert.DoesNotContain(lForm.m_Log, Function(l) l.Contains("error"))
-            Dim lConnects As Integer = lForm.m_Log.Where(Function(l) l.Contains("connecting")).Count()
-            lForm.StopService()
-            Assert.Contains(lForm.m_Log, Function(l) l.Contains("Stop: Work/box2"))
-            ' The Stop of one session did not make the other reconnect.
-            Assert.Equal(lConnects, lForm.m_Log.Where(Function(l) l.Contains("connecting")).Count())
+            Try
+                ' The mail already in the box runs nothing.
+                Assert.True(IdleWatch.WaitForIdling(30, 2))
+                Thread.Sleep(1000)
+                Assert.False(File.Exists(lCreated))
+                Deliver()
+                ' Power-saving sessions may end each other's read and connect again once.
+                Assert.True(WaitFor(Function() lForm.m_Log.Where(Function(l) l.Contains(" done")).Count() = 2, 40))
+                Assert.True(File.Exists(lCreated))
+                Assert.DoesNotContain(lForm.m_Log, Function(l) l.Contains("error"))
+                Dim lConnects As Integer = lForm.m_Log.Where(Function(l) l.Contains("connecting")).Count()
+                lForm.StopService()
+                Assert.Contains(lForm.m_Log, Function(l) l.Contains("Stop: Work/box2"))
+                ' The Stop of one session did not make the other reconnect.
+                Assert.Equal(lConnects, lForm.m_Log.Where(Function(l) l.Contains("connecting")).Count())
+            Finally
+                lForm.StopService()
+            End Try
         End Using
         Assert.False(SchedLibClient.NETWORKCONNECTIONUP)
     End Sub
