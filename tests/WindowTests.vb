@@ -10,6 +10,19 @@ Public Class WindowTests
             .ExecuteCreateActive = True, .ExecuteCreate = "/tmp/created", .ExecuteNetworkConnectionServerPort = 993}
     End Function
 
+    ''' <summary>
+    ''' A copy of the window's log. The workers write to it meanwhile, so a copy that a write
+    ''' interrupts is taken again.
+    ''' </summary>
+    Private Shared Function LogLines(ByVal pForm As Global.SchedHandler.SchedHandler) As String()
+        While True
+            Try
+                Return pForm.m_Log.ToArray()
+            Catch ex As ArgumentException
+            End Try
+        End While
+    End Function
+
     <Fact>
     Public Sub WindowOpensWithItsTabsAndListsTheStoredSettings()
         ClearSettings()
@@ -125,11 +138,13 @@ Public Class WindowTests
                 Thread.Sleep(1000)
                 Assert.False(File.Exists(lCreated))
                 Deliver()
-                ' Power-saving sessions may end each other's read and connect again once.
-                Assert.True(WaitFor(Function() lForm.m_Log.Where(Function(l) l.Contains(" done")).Count() = 2, 40))
+                ' Power-saving sessions may end each other's read, and one then connects again: after
+                ' its 10 s pause each of its steps waits about 6 s for the other session's read, so
+                ' its plan may come some 50 s after the delivery.
+                Assert.True(WaitFor(Function() LogLines(lForm).Where(Function(l) l.Contains(" done")).Count() = 2, 75))
                 Assert.True(File.Exists(lCreated))
-                Assert.DoesNotContain(lForm.m_Log, Function(l) l.Contains("error"))
-                Dim lConnects As Integer = lForm.m_Log.Where(Function(l) l.Contains("connecting")).Count()
+                Assert.DoesNotContain(LogLines(lForm), Function(l) l.Contains("error"))
+                Dim lConnects As Integer = LogLines(lForm).Where(Function(l) l.Contains("connecting")).Count()
                 lForm.StopService()
                 Assert.Contains(lForm.m_Log, Function(l) l.Contains("Stop: Work/box2"))
                 ' The Stop of one session did not make the other reconnect.
