@@ -133,8 +133,9 @@ Public Class WindowTests
             IdleWatch.Arm()
             lForm.StartService()
             Try
-                ' The mail already in the box runs nothing.
-                Assert.True(IdleWatch.WaitForIdling(30, 2))
+                ' The mail already in the box runs nothing. Both sessions idle after some 20 s, or
+                ' after one reconnect (see below).
+                Assert.True(IdleWatch.WaitForIdling(75, 2))
                 Thread.Sleep(1000)
                 Assert.False(File.Exists(lCreated))
                 Deliver()
