@@ -27,6 +27,7 @@ Public Class DeviceTests
         Assert.True(Switching.Switch_BT(1))
         Switching.BthGetMode(lMode)
         Assert.Equal(Switching.RadioMode.Discoverable, lMode)
+        Assert.Equal(CInt(Switching.RadioMode.Discoverable), Switching.Switch_BT_Status())
         Assert.True(Switching.Switch_BT(-1))
         Switching.BthGetMode(lMode)
         Assert.Equal(Switching.RadioMode.RadioOff, lMode)
@@ -36,8 +37,9 @@ Public Class DeviceTests
     Public Sub PhoneIdsComeFromTheLineDevice()
         Dim lImsi As String = Nothing, lImei As String = Nothing
         Tapi.GetPhoneInfo(lImsi, lImei)
-        Assert.NotEmpty(lImsi)
-        Assert.Equal(CLng(lImei), TapiFunc.TapiModInfo())
+        Assert.NotEmpty(lImei)
+        ' TapiModInfo reads the subscriber number, which is the IMSI.
+        Assert.Equal(CLng(lImsi), TapiFunc.TapiModInfo())
     End Sub
 
     <Fact>
@@ -54,6 +56,19 @@ Public Class DeviceTests
         Dim lStart As DateTime = Now
         Win32.NotifyWaiting("DeviceTests.notify", 1)
         Assert.InRange((Now - lStart).TotalSeconds, 9, 20)
+    End Sub
+
+    <Fact>
+    Public Sub ASecondSleepWaitReleasesTheFirstAndKeepsItsOwnEvent()
+        Dim lFirst As IntPtr = Win32.CreateEvent(0, 0, 0, "DeviceTests.sleep1")
+        Dim lSecond As IntPtr = Win32.CreateEvent(0, 0, 0, "DeviceTests.sleep2")
+        Win32.NotifyPowerSleepandWakeup("DeviceTests.sleep1", 11, False, True, lFirst, True)
+        Thread.Sleep(2000) ' the first wait thread is now blocked on its own event
+        Dim lStart As DateTime = Now
+        Win32.NotifyPowerSleepandWakeup("DeviceTests.sleep2", 11, False, True, lSecond, True)
+        Assert.InRange((Now - lStart).TotalSeconds, 0, 5)
+        ' The second wait thread still waits on its own event; setting it ends that thread.
+        Assert.Equal(1, Win32.SetEvent(lSecond))
     End Sub
 
 End Class

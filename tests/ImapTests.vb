@@ -30,6 +30,58 @@ Public Class ImapTests
     End Sub
 
     <Fact>
+    Public Sub EscapedPasswordLogsInAndNoFolderIdlesOnTheInbox()
+        Dim lClient As New SchedLibClient(Host, PlainPort, False, 1800, 420, False, False)
+        SchedLibClient.NETWORKCONNECTIONUP = True
+        SchedLibClient.NETWORKCONNECTIONUP_CHANGED = False
+        IdleWatch.Arm()
+        Dim lSession As New Thread(Sub() lClient.Connect("box", "user2", "se""cr\et2", "", 0, False, 0, New AppSettingsScheduler))
+        lSession.IsBackground = True
+        lSession.Start()
+        Dim lIdling, lJoined As Boolean
+        Try
+            lIdling = IdleWatch.WaitForIdling(30)
+        Finally
+            SchedLibClient.NETWORKCONNECTIONUP = False
+            lJoined = lSession.Join(20000)
+        End Try
+        Assert.True(lIdling)
+        Assert.True(lJoined)
+    End Sub
+
+    ''' <summary>
+    ''' Gives the tag of the command, so that a tagged reply can be made for it.
+    ''' </summary>
+    Private Class TaggedCapabilities
+        Inherits CapabilitiesCommand
+
+        Public Sub New()
+            MyBase.New(New SchedLibClient(Host, PlainPort, False, 1800, 420, False, False))
+        End Sub
+
+        Public ReadOnly Property Tag As String
+            Get
+                Return m_Prefix
+            End Get
+        End Property
+    End Class
+
+    <Fact>
+    Public Sub RepliesCountOnlyInTheirOwnForm()
+        Dim lClient As New SchedLibClient(Host, PlainPort, False, 1800, 420, False, False)
+        Dim lExists, lUidNext As Integer
+        Dim lDiff As Boolean
+        ' A line that only mentions EXISTS carries no count.
+        For Each lCmd As ICommand In {New SelectInboxCommand(lClient, "INBOX"), New IdleCommand(lClient)}
+            lCmd.Process("* OK the word EXISTS", "box", "INBOX", lExists, lDiff, lUidNext, New AppSettingsScheduler)
+        Next
+        Assert.Equal(0, lExists)
+        ' A server that listed no IDLE ends the session at its OK, whatever its wording.
+        Dim lCapabilities As New TaggedCapabilities
+        Assert.ThrowsAny(Of Exception)(Function() lCapabilities.Process(lCapabilities.Tag & " OK CAPABILITY completed", "box", "INBOX", lExists, lDiff, lUidNext, New AppSettingsScheduler))
+    End Sub
+
+    <Fact>
     Public Sub SocketCheckerTellsAnOpenPortFromAClosedOne()
         Assert.True(SchedLibClient.SocketChecker(Host, PlainPort, False))
         Assert.True(SchedLibClient.SocketChecker(Host, SslPort, True))

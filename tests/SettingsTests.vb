@@ -33,6 +33,14 @@ Public Class SettingsTests
         Dim lLoaded As New AppSettingsScheduler
         lLoaded.Load(lEle)
         AssertSame(lSaved, lLoaded)
+
+        ' A profile whose lists were never set still writes every attribute.
+        Dim lUnset As New AppSettingsScheduler With {.ExecutePowerSleepAlter = True}
+        lEle = lDoc.CreateElement("Scheduler")
+        lUnset.Save(lEle)
+        lLoaded = New AppSettingsScheduler
+        lLoaded.Load(lEle)
+        Assert.True(lLoaded.ExecutePowerSleepAlter)
     End Sub
 
     <Fact>

@@ -86,6 +86,35 @@ Public Class WindowTests
     End Sub
 
     <Fact>
+    Public Sub ProfileRenamedToAnotherProfilesNameIsKept()
+        ClearSettings()
+        Dim lSettings As New AppSettingsCollection
+        Dim lWork As AppSettingsScheduler = SavedProfile("Work")
+        lWork.ExecuteCreate = "/tmp/work"
+        lSettings.SettingsScheduler("Work") = lWork
+        lSettings.SettingsScheduler("Home") = SavedProfile("Home")
+        lSettings.Save()
+        Using lForm As New Global.SchedHandler.SchedHandler, lTimer As New System.Windows.Forms.Timer With {.Interval = 300}
+            ' Renames the profile in the open dialog and applies it; closes any other box.
+            AddHandler lTimer.Tick, Sub()
+                                        For Each lOpen As System.Windows.Forms.Form In System.Windows.Forms.Application.OpenForms.Cast(Of System.Windows.Forms.Form).ToArray()
+                                            If lOpen Is lForm Then Continue For
+                                            If TypeOf lOpen Is Global.SchedHandler.SettingsScheduler Then
+                                                CType(lOpen, Global.SchedHandler.SettingsScheduler)._schedulerServiceNameTextBox.Text = "Home"
+                                            End If
+                                            lOpen.Close()
+                                        Next
+                                    End Sub
+            lTimer.Start()
+            lForm.GatherSettingsScheduler("Work", Nothing, False)
+            lTimer.Stop()
+        End Using
+        Dim lRead As New AppSettingsCollection
+        Assert.False(lRead.SettingsScheduler.ContainsKey("Work"))
+        Assert.Equal("/tmp/work", lRead.SettingsScheduler("Home").ExecuteCreate)
+    End Sub
+
+    <Fact>
     Public Sub TimePlanEntryFromTheDialogIsReadByTheTimeCheck()
         Dim lNext, lLeft As Long
         Using lDialog As New Global.SchedHandler.SettingsScheduler

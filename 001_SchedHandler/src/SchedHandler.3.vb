@@ -32,7 +32,7 @@ Partial Public Class SchedHandler
                         gotnewitem = False
                         ' If enumerating m_Log throws, the lines gathered so far are still shown.
                         For Each targ As String In m_Log
-                            strlength += targ.Length
+                            strlength += targ.Length + Environment.NewLine.Length
                             sb.AppendLine(targ)
                         Next
                     Catch ex As Exception

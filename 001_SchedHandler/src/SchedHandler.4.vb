@@ -243,6 +243,7 @@ Partial Public Class SchedHandler
                 ctl._pollMailboxesListBox.Items.Add(xpAccountName)
             End If
         End While
+        xpOutlook.Dispose()
 
         If Not CopyIt Then
             ' Modal: the values read below are those left in the dialog after it closes.
@@ -412,8 +413,9 @@ Partial Public Class SchedHandler
                 End If
             End If
 
-            ' The profile is keyed by the name typed in the dialog, not by pSchedulerName.
-            A01_Settings.SettingsScheduler.Add(Bi.SchedulerServiceName, Bi)
+            ' The profile is keyed by the name typed in the dialog, not by pSchedulerName. A profile
+            ' already stored under that name is replaced, so the edited one is never lost.
+            A01_Settings.SettingsScheduler(Bi.SchedulerServiceName) = Bi
 
             A01_Settings.Save()
         Else
@@ -421,12 +423,13 @@ Partial Public Class SchedHandler
             Bi.SchedulerServiceName = Nothing
         End If
 
+        ctl.Dispose()
         Return Bi
 
         ' Error handlingblock_Errorex
 Errorex:
         ' Reached only on error, because the normal path returns just above. Resume Next continues
-        ' after the statement that failed. An error in the Add below still lets Save run.
+        ' after the statement that failed. An error while storing the profile still lets Save run.
         MsgBox("Scheduler[%d%m.%y.%H:%M] Errornumber:" & _
                      Err.Number & vbCrLf & "Description: " & _
                      Err.Description, , _

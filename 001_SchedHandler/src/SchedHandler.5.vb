@@ -104,6 +104,7 @@ Partial Public Class SchedHandler
         End If
         ctl.ShowDialog()
         If Not ctl.Pressed_Cancel_Mailbox Then StoreSettingsMailbox(ctl, pMailboxName)
+        ctl.Dispose()
     End Sub
 
     ''' <summary>

@@ -339,7 +339,7 @@ Public Class AppSettingsScheduler
         pEle.SetAttribute(c.y(2057442655), ScanApplNotRunningActive.ToString)
         pEle.SetAttribute(c.y(2057442680), ScanApplNotRunning)
         pEle.SetAttribute(c.y(2057442583), ExecutePollMailboxActive.ToString)
-        pEle.SetAttribute(c.y(2057442608), ExecutePollMailboxList.ToString)
+        pEle.SetAttribute(c.y(2057442608), ExecutePollMailboxList)
         pEle.SetAttribute(c.y(2057442515), ExecutePollMailboxWaitForAnswer.ToString)
         pEle.SetAttribute(c.y(2057442549), ExecuteNetworkConnectionActive.ToString)
         pEle.SetAttribute(c.y(2057442456), ExecuteNetworkConnectionServer)

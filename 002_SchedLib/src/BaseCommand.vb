@@ -210,7 +210,7 @@ Public MustInherit Class BaseCommand
         If (m_ScanUntaggedDone) Then Return False
 
         SyncLock m_Lock
-            If pLine.Contains("EXISTS") Then
+            If Regex.IsMatch(pLine, "^\* [0-9]+ EXISTS") Then
                 ' Captures the count from a line such as "* 17 EXISTS", which gives 17.
                 Dim lcl_Match As Match = Regex.Match(pLine, "^\* ([0-9]+) EXISTS")
                 Dim lcl_MailboxEmailEXISTSNEW As Long = lcl_Match.Result("$1")

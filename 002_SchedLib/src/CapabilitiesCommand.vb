@@ -51,7 +51,8 @@ Public Class CapabilitiesCommand
 
     Public Overrides Function ProcessOK(ByVal pLine As String, ByVal pMailboxFolder As String) As Boolean
         '[2-1]
-        If m_AcceptableAuthProvided = True Or pLine.Contains("CAPABILITY completed") Or pLine.Contains("CAPABILITY Completed.") Then
+        ' Only a server that listed IDLE goes on to SELECT, whatever the wording of its OK.
+        If m_AcceptableAuthProvided = True Then
             Dim lcl_SelectInboxCommand As New SelectInboxCommand(m_Client, pMailboxFolder)
             m_Client.CmdQueue.Enqueue(lcl_SelectInboxCommand)
         Else

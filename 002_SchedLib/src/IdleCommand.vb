@@ -62,7 +62,7 @@ Public Class IdleCommand
                                                 ) As Boolean
         SyncLock m_Lock
             Trace.WriteLine("ProcessUntagged() received: " & m_Prefix & " " & pLine)
-            If pLine.Contains("EXISTS") Then
+            If Regex.IsMatch(pLine, "^\* [0-9]+ EXISTS") Then
                 Dim lcl_Match As Match = Regex.Match(pLine, "^\* ([0-9]+) EXISTS")
                 Dim lcl_MAILBOXEMAILEXISTSFIRST As Long = lcl_Match.Result("$1")
 

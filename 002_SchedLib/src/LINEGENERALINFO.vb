@@ -6,17 +6,17 @@ Imports System.Runtime.InteropServices
 ''' </summary>
 <StructLayout(LayoutKind.Sequential)> _
 Public Class LINEGENERALINFO
+    Public dwTotalSize As Integer
     Public dwNeededSize As Integer
     Public dwUsedSize As Integer
-    Public dwModelOffset As Integer
-    Public dwModelSize As Integer
-    Public dwManufacturerOffset As Integer
     Public dwManufacturerSize As Integer
-    Public dwRevisionOffset As Integer
+    Public dwManufacturerOffset As Integer
+    Public dwModelSize As Integer
+    Public dwModelOffset As Integer
     Public dwRevisionSize As Integer
-    Public dwSerialNumberOffset As Integer
+    Public dwRevisionOffset As Integer
     Public dwSerialNumberSize As Integer
-    Public dwSubscriberNumberOffset As Integer
+    Public dwSerialNumberOffset As Integer
     Public dwSubscriberNumberSize As Integer
-    Public dwTotalSize As Integer
+    Public dwSubscriberNumberOffset As Integer
 End Class

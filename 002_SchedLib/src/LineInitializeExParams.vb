@@ -7,6 +7,16 @@ Public Structure LINEINITIALIZEEXPARAMS
     Public dwUsedSize As Integer
     Public dwOptions As Integer
     Public hEvent As IntPtr
-    Public hCompletionPort As IntPtr
+    ''' <summary>
+    ''' Shares the one native handle slot with hEvent, so it is not a field of its own.
+    ''' </summary>
+    Public Property hCompletionPort As IntPtr
+        Get
+            Return hEvent
+        End Get
+        Set(value As IntPtr)
+            hEvent = value
+        End Set
+    End Property
     Public dwCompletionKey As Integer
 End Structure

@@ -17,8 +17,8 @@ Public Class LoginCommand
 
     Public Overrides Sub Send()
         'quote username and password
-        Dim lcl_UserName As String = """" & m_UserName & """"
-        Dim lcl_Password As String = """" & m_Password & """"
+        Dim lcl_UserName As String = Quoted(m_UserName)
+        Dim lcl_Password As String = Quoted(m_Password)
 
         '[2-1]
         'Client command lines are terminated by a CRLF.
@@ -28,6 +28,13 @@ Public Class LoginCommand
         SendCore(lcl_Cmd)
 
     End Sub
+
+    ''' <summary>
+    ''' An IMAP quoted string: a backslash or double quote inside is escaped with a backslash.
+    ''' </summary>
+    Public Shared Function Quoted(ByVal pValue As String) As String
+        Return """" & (pValue & "").Replace("\", "\\").Replace("""", "\""") & """"
+    End Function
 
     ''' <summary>
     ''' The chain continues: CAPABILITY, then SELECT.

@@ -22,14 +22,14 @@ Public Class NativeFuncs
     Private Shared Function SndGetWaitHandle( _
         ByVal p0 As IntPtr, _
         ByRef p1 As IntPtr _
-        ) As UInteger
+        ) As Integer
     End Function
 
     <DllImport("aygshell.dll")> _
     Private Shared Function SndPlayAsync( _
         ByVal p0 As IntPtr, _
         ByVal p1 As UInteger _
-        ) As UInteger
+        ) As Integer
     End Function
 
     <DllImportAttribute("aygshell.dll", SetLastError:=True)> _
@@ -37,7 +37,7 @@ Public Class NativeFuncs
     End Function
 
     <DllImportAttribute("aygshell.dll", SetLastError:=True)> _
-    Public Shared Function SndClose(ByRef hSound As IntPtr) As Integer
+    Public Shared Function SndClose(ByVal hSound As IntPtr) As Integer
     End Function
     ''' <summary>
     ''' Shared by all calls: each PlaySound call overwrites both handles.
@@ -47,19 +47,18 @@ Public Class NativeFuncs
 
     Public Shared Function PlaySound(ByVal SoundLocation As String) As Integer
         Dim ret1, ret2 As Integer
-        ' Nothing converts to 0 for an Integer return, so a missing file returns 0, the same value
-        ' as a successful play.
-        If Not IO.File.Exists(SoundLocation) Then Return Nothing
+        ' A missing file returns -1, so it is not taken for a successful play, which returns 0.
+        If Not IO.File.Exists(SoundLocation) Then Return -1
 
 
         ret1 = NativeFuncs.SndOpen(SoundLocation, fc)
-        ' ret1 adds up the return codes of all four steps, and only a total of 0 is logged as
-        ' success.
-        ret1 += SndGetWaitHandle(fc, fb)
-        ret1 += SndPlayAsync(fc, 0)
+        ' ret1 joins the return codes of all four steps with Or, which cannot overflow on an
+        ' error HRESULT, and only 0, when every step returned 0, is logged as success.
+        ret1 = ret1 Or SndGetWaitHandle(fc, fb)
+        ret1 = ret1 Or SndPlayAsync(fc, 0)
         ' A timeout of -1 waits without limit, so PlaySound blocks until the sound finishes even
         ' though playback was started with SndPlayAsync.
-        ret1 += Win32.WaitForSingleObject(fb, -1)
+        ret1 = ret1 Or Win32.WaitForSingleObject(fb, -1)
 
         If ret1 = 0 Then
             Trace.WriteLine("Wurde Sound erfolgreich abgespielt (""" & SoundLocation & """)")

@@ -180,7 +180,6 @@ Public Class SchedLibClient
                 lresult = False
             Else
                 System.Diagnostics.Trace.WriteLine("Socket Close OK:" + pServer + "," + pPort.ToString + "," + pSSL.ToString + "," + lRetval.ToString + "," + lRetval2.ToString + "," + lError.ToString())
-                lresult = True
             End If
         Catch ex As Exception
             System.Diagnostics.Trace.WriteLine("Socket Close Failed:" + pServer + "," + pPort.ToString + "," + pSSL.ToString + "," + lRetval.ToString + "," + lRetval2.ToString + "," + lError.ToString() + "," + ex.Message)
@@ -384,8 +383,9 @@ Public Class SchedLibClient
         Try
             Trace.WriteLine("SchedLibClient:ReadThread setting Done Event for " + m_MailboxName + " started")
             ' Releases the WaitForSingleObject in Connect. It must come after m_ReadBuffer and the
-            ' status fields are written.
-            Win32.PulseEvent(nativeWaitHandleIMAPIDLE)
+            ' status fields are written. The auto-reset event stays set until Connect waits on it,
+            ' so a read that ends before that wait is not lost.
+            Win32.SetEvent(nativeWaitHandleIMAPIDLE)
         Catch ex As Exception
             Trace.WriteLine("SchedLibClient:ReadThread ex setting Done Event for " + m_MailboxName + ":" + ex.Message)
         End Try
@@ -401,7 +401,7 @@ Public Class SchedLibClient
 
         ' Needs a non-empty username and password, as String.Replace throws on an empty or Nothing
         ' search value.
-        Trace.WriteLine("SchedLibClient:Send: " + pBuffer.ToString().Replace(m_Username, m_MailboxName).Replace(m_Password, "******"))
+        Trace.WriteLine("SchedLibClient:Send: " + pBuffer.ToString().Replace(m_Username, m_MailboxName).Replace(LoginCommand.Quoted(m_Password), """******""").Replace(m_Password, "******"))
 
         If Win32.TraceSoundImapTrafficActive = True Then
             Dim WaveApp As String = NativeFuncs.GetApplicationDirectory()
@@ -436,6 +436,8 @@ Public Class SchedLibClient
         m_Socket = 0
         ' Commands queued for the previous connection must not be sent on the new socket.
         m_CmdQueue.Clear()
+        ' A partial line of the previous connection must not be joined to the new one's data.
+        m_ParseBuffer = String.Empty
 
         Dim ErrStr As New System.Text.StringBuilder(1024)
 
@@ -457,8 +459,13 @@ Public Class SchedLibClient
             End If
         End If
 
-        ' Send login message
-        LoginLogin()
+        ' Send login message; the new socket is closed when that fails.
+        Try
+            LoginLogin()
+        Catch ex As Exception
+            Disconnect()
+            Throw
+        End Try
     End Sub
 
     ''' <summary>
@@ -758,18 +765,22 @@ Public Class SchedLibClient
                             ResetIdle()
                         Else
                             LoginLogout()
+                            NETWORKCONNECTIONUP_CHANGED = False
+                            Exit While
                         End If
                     ElseIf DateDiff(DateInterval.Second, lReadStart, lIdleStart) > m_RefreshSocketRead * 1.6 Then
                         Trace.WriteLine("SchedLibClient:Connect Counter " & m_MailEventActual & ", Mailbox:" & m_MailboxName & " refreshed too late, wait seconds:" _
                                     & DateDiff(DateInterval.Second, lReadStart, lIdleStart).ToString() _
                                     & " Timeout:" & m_RefreshSocketRead & "/" & m_RefreshSocketReset & " limits checked")
                         LoginLogout()
+                        NETWORKCONNECTIONUP_CHANGED = False
                         Exit While
                     ElseIf DateDiff(DateInterval.Second, lReadStart, lIdleStart) < m_RefreshSocketRead / 1.2 And Not m_ReadThreadTimeout Then
                         Trace.WriteLine("SchedLibClient:Connect Counter " & m_MailEventActual & ", Mailbox:" & m_MailboxName & " no idle cmd wait seconds:" _
                                     & DateDiff(DateInterval.Second, lReadStart, lIdleStart).ToString() _
                                     & " Timeout:" & m_RefreshSocketRead & "/" & m_RefreshSocketReset & " retried too soon")
                         LoginLogout()
+                        NETWORKCONNECTIONUP_CHANGED = False
                         Exit While
                     Else
                         Trace.WriteLine("SchedLibClient:Connect Loop:" & m_MailEventActual & ", Mailbox:" & m_MailboxName & " no idle cmd, wait seconds:" _

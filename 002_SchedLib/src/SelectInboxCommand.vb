@@ -16,7 +16,8 @@ Public Class SelectInboxCommand
 
     Public Overrides Sub Send()
         Dim sb As New StringBuilder()
-        If Len(mailboxFolder & "INBOX") > 1 Then
+        ' An empty or Nothing folder selects the INBOX below.
+        If Len("\" & mailboxFolder) > 1 Then
             ' A trailing "/" is appended so the path always ends in one separator. Split then
             ' yields an empty last piece, which the length test below drops.
             If Right(mailboxFolder, 1) <> "/" Then

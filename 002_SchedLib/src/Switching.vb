@@ -26,8 +26,8 @@ Public Class Switching
     ''' </param>
     Public Shared Function Switch_BT(ByVal SwitchMode As Integer) As Boolean
         ' SwitchMode 1 sets Discoverable, not Connectable. Any value other than 0 or 1 toggles
-        ' from the mode read first. Returns False only when a call throws; the codes stored in Res
-        ' are not inspected.
+        ' from the mode read first. Returns False when a call throws or the switch returns an
+        ' error code.
         Dim currentMode As New RadioMode
         Dim Res As Integer = 0
         Try
@@ -46,9 +46,9 @@ Public Class Switching
                 Trace.WriteLine("Set Radio State to : " & currentMode.ToString & " after previous state ( Due to SwitchMode <> 0 or 1 )")
             End If
             ' Reads the mode again so the trace shows the state after the switch.
+            Switch_BT = (Res = 0)
             Res = Switching.BthGetMode(currentMode)
             Trace.WriteLine("Bluetooth switched to : " & currentMode.ToString & " after previous state ( Due to SwitchMode <> 0 or 1 )")
-            Switch_BT = True
         Catch ex As Exception
             Trace.WriteLine("Bluetooth error state : " & ex.Message)
             Switch_BT = False
@@ -60,10 +60,9 @@ Public Class Switching
         Dim currentMode As New RadioMode
         Dim Res As Integer = 0
         Try
-            ' Returns the result code of BthGetMode, not the RadioMode it fills. Returns -1 only
-            ' when the call throws.
+            ' Returns the RadioMode that BthGetMode fills. Returns -1 only when the call throws.
             Res = Switching.BthGetMode(currentMode)
-            Switch_BT_Status = Res
+            Switch_BT_Status = currentMode
         Catch ex As Exception
             Trace.WriteLine("Bluetooth error state : " & ex.Message)
             Switch_BT_Status = -1

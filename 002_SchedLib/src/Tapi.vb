@@ -73,26 +73,25 @@ Public Class Tapi
         End While
         result = TapiFunc.lineGetGeneralInfo(hLine, data)
         If result <> 0 Then
-            Throw New ApplicationException(Marshal.GetLastWin32Error().ToString())
+            Throw New ApplicationException(result.ToString())
         End If
         ' Recuperation du GPRS info
         Dim dwNeededSize As Integer
         Dim dwStringFormat As Integer
-        ' GetString(bytes, index, count) uses the Int32 at byte 36 as the byte count and the one
-        ' at byte 40 as the byte offset into data.
-        dwNeededSize = BitConverter.ToInt32(data, 36)
-        dwStringFormat = BitConverter.ToInt32(data, 40)
-
-        Imsi = System.Text.Encoding.Unicode.GetString(data, dwStringFormat, dwNeededSize)
-        ' Keeps the text up to the first NUL. If there is none, IndexOf returns -1 and Substring
-        ' throws ArgumentOutOfRangeException.
-        Imsi = Imsi.Substring(0, Imsi.IndexOf(Chr(0)))
-
-        ' Same count/offset layout, read from bytes 44 and 48.
+        ' GetString(bytes, index, count) uses the Int32 at byte 44 as the byte count and the one
+        ' at byte 48 as the byte offset into data: the subscriber number.
         dwNeededSize = BitConverter.ToInt32(data, 44)
         dwStringFormat = BitConverter.ToInt32(data, 48)
+
+        Imsi = System.Text.Encoding.Unicode.GetString(data, dwStringFormat, dwNeededSize)
+        ' Keeps the text up to the first NUL, or all of it when there is none.
+        If Imsi.IndexOf(Chr(0)) >= 0 Then Imsi = Imsi.Substring(0, Imsi.IndexOf(Chr(0)))
+
+        ' Same count/offset layout, read from bytes 36 and 40: the serial number.
+        dwNeededSize = BitConverter.ToInt32(data, 36)
+        dwStringFormat = BitConverter.ToInt32(data, 40)
         Imei = System.Text.Encoding.Unicode.GetString(data, dwStringFormat, dwNeededSize)
-        Imei = Imei.Substring(0, Imei.IndexOf(Chr(0)))
+        If Imei.IndexOf(Chr(0)) >= 0 Then Imei = Imei.Substring(0, Imei.IndexOf(Chr(0)))
 
         ' The line is closed before the TAPI instance that opened it is shut down. Neither result
         ' is checked.
@@ -158,7 +157,7 @@ Public Class Tapi
         End While
         result = TapiFunc.lineGetGeneralInfo(hLine, data)
         If result <> 0 Then
-            Throw New ApplicationException(Marshal.GetLastWin32Error().ToString())
+            Throw New ApplicationException(result.ToString())
         End If
         ' Recuperation du GPRS info
         Dim dwNeededSize As Integer
@@ -167,13 +166,13 @@ Public Class Tapi
         dwStringFormat = BitConverter.ToInt32(data, 40)
 
         G2Id = System.Text.Encoding.Unicode.GetString(data, dwStringFormat, dwNeededSize)
-        G2Id = G2Id.Substring(0, G2Id.IndexOf(Chr(0)))
+        If G2Id.IndexOf(Chr(0)) >= 0 Then G2Id = G2Id.Substring(0, G2Id.IndexOf(Chr(0)))
 
 
         dwNeededSize = BitConverter.ToInt32(data, 44)
         dwStringFormat = BitConverter.ToInt32(data, 48)
         G3Id = System.Text.Encoding.Unicode.GetString(data, dwStringFormat, dwNeededSize)
-        G3Id = G3Id.Substring(0, G3Id.IndexOf(Chr(0)))
+        If G3Id.IndexOf(Chr(0)) >= 0 Then G3Id = G3Id.Substring(0, G3Id.IndexOf(Chr(0)))
 
         result = TapiFunc.lineClose(hLine)
         result = TapiFunc.lineShutdown(m_hLineApp)

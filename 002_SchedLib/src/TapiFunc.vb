@@ -36,6 +36,7 @@ Public Class TapiFunc
         ' open the line
         hLine = IntPtr.Zero
         result = TapiFunc.lineOpen(m_hLineApp, 0, hLine, dwAPIVersion, 0, IntPtr.Zero, 2, 4, IntPtr.Zero)
+        If result <> 0 Then Throw New ApplicationException([String].Format("lineOpen failed, result was {0}", result.ToString()))
         Dim sizeStruct As Integer = Marshal.SizeOf(New LINEGENERALINFO())
         Dim data As Byte() = New Byte(sizeStruct - 1) {}
         Dim pTotalStructSize As Byte() = BitConverter.GetBytes(sizeStruct)
@@ -45,6 +46,7 @@ Public Class TapiFunc
             cpt = Math.Max(Threading.Interlocked.Increment(cpt), cpt - 1)
         End While
         result = TapiFunc.lineGetGeneralInfo(hLine, data)
+        If result <> 0 Then Throw New ApplicationException(result.ToString())
         Dim pTotalNeededSize As Integer = BitConverter.ToInt32(data, 4)
         data = New Byte(pTotalNeededSize - 1) {}
         pTotalStructSize = BitConverter.GetBytes(pTotalNeededSize)
@@ -55,7 +57,7 @@ Public Class TapiFunc
         End While
         result = TapiFunc.lineGetGeneralInfo(hLine, data)
         If result <> 0 Then
-            Throw New ApplicationException(Marshal.GetLastWin32Error().ToString())
+            Throw New ApplicationException(result.ToString())
         End If
         Dim dwNeededSize As Integer
         Dim dwStringFormat As Integer
@@ -63,7 +65,7 @@ Public Class TapiFunc
         dwNeededSize = BitConverter.ToInt32(data, 44)
         dwStringFormat = BitConverter.ToInt32(data, 48)
         strGprsInfo = System.Text.Encoding.Unicode.GetString(data, dwStringFormat, dwNeededSize)
-        strGprsInfo = strGprsInfo.Substring(0, strGprsInfo.IndexOf(Chr(0)))
+        If strGprsInfo.IndexOf(Chr(0)) >= 0 Then strGprsInfo = strGprsInfo.Substring(0, strGprsInfo.IndexOf(Chr(0)))
         result = TapiFunc.lineClose(hLine)
         result = TapiFunc.lineShutdown(m_hLineApp)
 

@@ -26,9 +26,8 @@ Public Class TaskCMD
         End While
 
 
-        ' Runs after the loop, so processes may already be killed when it throws. It also fires
-        ' for a single-entry list, since UBound is then 0.
-        If y < 1 Then
+        ' Runs after the loop; only an empty list, whose UBound is -1, throws.
+        If y < 0 Then
             Throw New Exception("Working Set is empty")
         End If
         KillTask = totalkilled
@@ -59,7 +58,7 @@ ErrorHandler:
             x = x + 1
         End While
 
-        If y < 1 Then
+        If y < 0 Then
             Throw New Exception("Working Set is empty")
         End If
         SearchTask = totalkilled

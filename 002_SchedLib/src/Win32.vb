@@ -116,11 +116,11 @@ Public Module Win32
         'Clear all instance of appname event notifications
         hNotification = IntPtr.Zero
         index = 0
+        Dim pBuffer As IntPtr
 
         While index < lpcHandles
             Try
                 Dim pcbBuffer As Integer
-                Dim pBuffer As IntPtr
                 'Get the handle for the current notificaiton
                 pBuffer = IntPtr.Zero
                 ' Each handle is queried twice: first with no buffer only to learn the byte count
@@ -144,6 +144,7 @@ Public Module Win32
                 Dim app As String
                 app = Marshal.PtrToStringUni(notification_trigger.lpszApplication)
                 Marshal.FreeHGlobal(pBuffer)
+                pBuffer = IntPtr.Zero
                 ' In VB a string compared with Nothing is treated as empty, so triggers with an
                 ' empty application name are skipped as well.
                 If app <> Nothing Then
@@ -164,6 +165,9 @@ Public Module Win32
             Catch ex As Exception
                 Trace.WriteLine("Error retrieving to run " _
                 & " application. Error: " & ex.Message)
+                ' The buffer is freed and the failing handle skipped, so the loop goes on.
+                If pBuffer <> IntPtr.Zero Then Marshal.FreeHGlobal(pBuffer)
+                Interlocked.Increment(index)
             End Try
         End While
         Return True
@@ -182,6 +186,7 @@ Public Module Win32
     End Function
 
     Public Enum NE
+        NOTIFICATION_EVENT_NONE = 0
         NOTIFICATION_EVENT_TIME_CHANGE = 1
         NOTIFICATION_EVENT_SYNC_END = 2
         NOTIFICATION_EVENT_ON_AC_POWER = 3
@@ -233,11 +238,11 @@ Public Module Win32
     End Function
 
     <DllImport("CoreDLL.dll")> _
-    Public Function WaitForSingleObject(ByVal handle As IntPtr, ByVal waitTimeInMilliseconds As Long) As Integer
+    Public Function WaitForSingleObject(ByVal handle As IntPtr, ByVal waitTimeInMilliseconds As Integer) As Integer
     End Function
 
     <DllImport("CoreDLL.dll", SetLastError:=True)> _
-    Public Function WaitForMultipleObjects(ByVal nCount As Integer, ByVal lphandles() As IntPtr, ByVal bWaitAll As Boolean, ByVal dwMilliseconds As Long) As Integer
+    Public Function WaitForMultipleObjects(ByVal nCount As Integer, ByVal lphandles() As IntPtr, ByVal bWaitAll As Boolean, ByVal dwMilliseconds As Integer) As Integer
     End Function
 
     <DllImport("CoreDLL")> _
@@ -272,7 +277,8 @@ Public Module Win32
         ' CreateEvent; the two names must stay in step.
         CeRunAppAtEvent("POSTMSG_" + EventName, NE.NOTIFICATION_EVENT_NET_DISCONNECT)
         WaitForSingleObject(m_nativeWaitHandle_NET_DISCONNECT_Single, WaitTime)
-        CeClearUserNotification(m_nativeWaitHandle_NET_DISCONNECT_Single)
+        ' NOTIFICATION_EVENT_NONE removes the registration made above.
+        CeRunAppAtEvent("POSTMSG_" + EventName, NE.NOTIFICATION_EVENT_NONE)
         CloseHandle(m_nativeWaitHandle_NET_DISCONNECT_Single)
     End Function
 
@@ -305,19 +311,19 @@ Public Module Win32
         ' five are torn down below.
         WaitForMultipleObjects(5, m_nativeWaitHandle_NET_DISCONNECT_Multi, False, WaitTime)
 
-        CeClearUserNotification(m_nativeWaitHandle_NET_DISCONNECT_Multi(0))
+        CeRunAppAtEvent("POSTMSG_" & EventName & ".proxy", NE.NOTIFICATION_EVENT_NONE)
         CloseHandle(m_nativeWaitHandle_NET_DISCONNECT_Multi(0))
 
-        CeClearUserNotification(m_nativeWaitHandle_NET_DISCONNECT_Multi(1))
+        CeRunAppAtEvent("POSTMSG_" & EventName & ".connect", NE.NOTIFICATION_EVENT_NONE)
         CloseHandle(m_nativeWaitHandle_NET_DISCONNECT_Multi(1))
 
-        CeClearUserNotification(m_nativeWaitHandle_NET_DISCONNECT_Multi(2))
+        CeRunAppAtEvent("POSTMSG_" & EventName & ".disconnect", NE.NOTIFICATION_EVENT_NONE)
         CloseHandle(m_nativeWaitHandle_NET_DISCONNECT_Multi(2))
 
-        CeClearUserNotification(m_nativeWaitHandle_NET_DISCONNECT_Multi(3))
+        CeRunAppAtEvent("POSTMSG_" & EventName & ".fndetect", NE.NOTIFICATION_EVENT_NONE)
         CloseHandle(m_nativeWaitHandle_NET_DISCONNECT_Multi(3))
 
-        CeClearUserNotification(m_nativeWaitHandle_NET_DISCONNECT_Multi(4))
+        CeRunAppAtEvent("POSTMSG_" & EventName & ".232detect", NE.NOTIFICATION_EVENT_NONE)
         CloseHandle(m_nativeWaitHandle_NET_DISCONNECT_Multi(4))
 
         If TraceSoundNetActive = True Then 'Modify Return Trace and/or Beep Switch
@@ -348,7 +354,7 @@ Public Module Win32
         m_nativeWaitHandle_NET_CONNECT = CreateEvent(0, 0, 0, EventName)
         CeRunAppAtEvent("POSTMSG_" & EventName, NE.NOTIFICATION_EVENT_NET_CONNECT)
         WaitForSingleObject(m_nativeWaitHandle_NET_CONNECT, WaitTime)
-        CeClearUserNotification(m_nativeWaitHandle_NET_CONNECT)
+        CeRunAppAtEvent("POSTMSG_" & EventName, NE.NOTIFICATION_EVENT_NONE)
         CloseHandle(m_nativeWaitHandle_NET_CONNECT)
 
     End Function
@@ -627,7 +633,6 @@ Public Module Win32
         Else
             PowerDownSleepGlobal = False
         End If
-        nativeWaitHandleSleepWakeupGlobal = nativeWaitHandleReadSocket
         Dim notificationAppName As String = "POSTMSG_" & EventName
         Dim execute_notification_Thread As Boolean = False
         Dim execute_notification_Time As DateTime = DateTime.Now()
@@ -649,6 +654,8 @@ Public Module Win32
                 PowerSleepWakeupThread.Join()
             Catch ex As Exception
             End Try
+            ' Taken over only now, so the previous thread was released and closed its own handle.
+            nativeWaitHandleSleepWakeupGlobal = nativeWaitHandleReadSocket
 
             PowerSleepWakeupThread = Nothing
             PowerSleepWakeupThread = New Threading.Thread(AddressOf PowerSleepWakeupTimeCheck22)
@@ -665,7 +672,7 @@ Public Module Win32
 
             CeRunAppAtTime(notificationAppName, t)
         Else
-
+            nativeWaitHandleSleepWakeupGlobal = nativeWaitHandleReadSocket
             CeRunAppAtTime(notificationAppName, t)
             WaitForSingleObject(nativeWaitHandleSleepWakeupGlobal, -1)
             PulseEvent(nativeWaitHandleSleepWakeupGlobal)
@@ -787,6 +794,7 @@ Public Module Win32
         ' ReadSocketGlobalSender is True exactly while this call is blocked on the event.
         SchedLibClient.ReadSocketGlobalSender = True
         WaitForSingleObject(nativeWaitHandleReadPumpGlobal, -1)
+        CloseHandle(nativeWaitHandleReadPumpGlobal)
         ' 4096 is POWER_FORCE.
         SetSystemPowerState(Nothing, SystemPowerStates.On, 4096)
         SchedLibClient.ReadSocketGlobalSender = False
@@ -841,6 +849,7 @@ Public Module Win32
         nativeWaitHandleReadPumpAltGlobal = CreateEvent(0, 0, 0, CType(EventName, String))
         CeRunAppAtTime(notificationAppName, t)
         WaitForSingleObject(nativeWaitHandleReadPumpAltGlobal, -1)
+        CloseHandle(nativeWaitHandleReadPumpAltGlobal)
         SetSystemPowerState(Nothing, SystemPowerStates.On, 4096)
         If ExecError = True Then
             SchedLibClient.ExecuteTaskKillGlobalSender = True

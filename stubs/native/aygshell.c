@@ -21,8 +21,8 @@ unsigned SndGetWaitHandle(void *sound, void **wait)
 unsigned SndPlayAsync(void *sound, unsigned flags) { return 0; }
 int SndStop(int scope, void *sound) { return 0; }
 
-int SndClose(void **sound)
+int SndClose(void *sound)
 {
-    CloseHandle(*sound);
+    CloseHandle(sound);
     return 0;
 }

@@ -106,14 +106,14 @@ int EventModify(void *h, int op)
     return e != NULL;
 }
 
-static int deadline_wait(struct timespec *until, int64_t ms)
+static int deadline_wait(struct timespec *until, int32_t ms)
 {
     if (ms < 0)
         return pthread_cond_wait(&changed, &lock);
     return pthread_cond_timedwait(&changed, &lock, until);
 }
 
-int WaitForMultipleObjects(int n, void **hs, int all, int64_t ms)
+int WaitForMultipleObjects(int n, void **hs, int all, int32_t ms)
 {
     struct timespec until;
     unsigned gens[64];
@@ -157,7 +157,7 @@ int WaitForMultipleObjects(int n, void **hs, int all, int64_t ms)
     return rc;
 }
 
-int WaitForSingleObject(void *h, int64_t ms)
+int WaitForSingleObject(void *h, int32_t ms)
 {
     return WaitForMultipleObjects(1, &h, 0, ms);
 }
