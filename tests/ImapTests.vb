@@ -3,50 +3,48 @@
 ''' </summary>
 Public Class ImapTests
 
+    ''' <summary>
+    ''' Runs pConnect (a Connect call) on its own background thread while pDuring runs, then ends
+    ''' the session, also when pDuring fails. Returns whether the session ended in 20 s.
+    ''' </summary>
+    Private Shared Function RunSession(ByVal pConnect As ThreadStart, ByVal pDuring As Action) As Boolean
+        SchedLibClient.NETWORKCONNECTIONUP = True
+        SchedLibClient.NETWORKCONNECTIONUP_CHANGED = False
+        IdleWatch.Arm()
+        Dim lSession As New Thread(pConnect)
+        lSession.IsBackground = True
+        lSession.Start()
+        Try
+            pDuring()
+        Finally
+            SchedLibClient.NETWORKCONNECTIONUP = False
+            RunSession = lSession.Join(20000)
+        End Try
+    End Function
+
     <Fact>
     Public Sub FailingFileConditionVetoesThePlanAndAsksForAReconnect()
         Dim lPlans As Integer
         Dim lProfile As New AppSettingsScheduler With {.ScanImapIdleFileExistActive = True, .ScanImapIdleFileExist = "/nonexistent/file"}
         Dim lClient As New SchedLibClient(Host, PlainPort, False, 1800, 420, False, False)
         AddHandler lClient.ExecutePlan, Sub(p) Interlocked.Increment(lPlans)
-        SchedLibClient.NETWORKCONNECTIONUP = True
-        SchedLibClient.NETWORKCONNECTIONUP_CHANGED = False
-        IdleWatch.Arm()
         ' High counters make the mail already in the box count as seen.
-        Dim lSession As New Thread(Sub() lClient.Connect("box", "user1", "secret1", "INBOX", Integer.MaxValue, False, 1000000, lProfile))
-        lSession.IsBackground = True
-        lSession.Start()
-        Dim lJoined As Boolean
-        Try
-            Assert.True(IdleWatch.WaitForIdling(30))
-            Deliver()
-            Assert.True(WaitFor(Function() SchedLibClient.NETWORKCONNECTIONUP_CHANGED, 20))
-        Finally
-            SchedLibClient.NETWORKCONNECTIONUP = False
-            lJoined = lSession.Join(20000)
-        End Try
-        Assert.True(lJoined)
+        Assert.True(RunSession(Sub() lClient.Connect("box", "user1", "secret1", "INBOX", Integer.MaxValue, False, 1000000, lProfile),
+                               Sub()
+                                   Assert.True(IdleWatch.WaitForIdling(30))
+                                   Deliver()
+                                   Assert.True(WaitFor(Function() SchedLibClient.NETWORKCONNECTIONUP_CHANGED, 20))
+                               End Sub))
         Assert.Equal(0, lPlans)
     End Sub
 
     <Fact>
     Public Sub EscapedPasswordLogsInAndNoFolderIdlesOnTheInbox()
         Dim lClient As New SchedLibClient(Host, PlainPort, False, 1800, 420, False, False)
-        SchedLibClient.NETWORKCONNECTIONUP = True
-        SchedLibClient.NETWORKCONNECTIONUP_CHANGED = False
-        IdleWatch.Arm()
-        Dim lSession As New Thread(Sub() lClient.Connect("box", "user2", "se""cr\et2", "", 0, False, 0, New AppSettingsScheduler))
-        lSession.IsBackground = True
-        lSession.Start()
-        Dim lIdling, lJoined As Boolean
-        Try
-            lIdling = IdleWatch.WaitForIdling(30)
-        Finally
-            SchedLibClient.NETWORKCONNECTIONUP = False
-            lJoined = lSession.Join(20000)
-        End Try
+        Dim lIdling As Boolean
+        Assert.True(RunSession(Sub() lClient.Connect("box", "user2", "se""cr\et2", "", 0, False, 0, New AppSettingsScheduler),
+                               Sub() lIdling = IdleWatch.WaitForIdling(30)))
         Assert.True(lIdling)
-        Assert.True(lJoined)
     End Sub
 
     ''' <summary>
