@@ -1033,8 +1033,8 @@ Public Class SchedLibClient
             Dim TimeStartNow As Integer
             Dim TimeEndNow As Integer
             Dim TimeScanNow As Integer
-            Dim TimeEndNowMinusStartNow As Integer
-            Dim TimeScanNowMinusEndNow As Integer
+            Dim TimeScanNowMinusStartNow As Integer
+            Dim TimeEndNowMinusScanNow As Integer
 
             Dim TempMinElements() As String
 
@@ -1050,16 +1050,16 @@ Public Class SchedLibClient
             Dim TimePlanSecsEnd As Integer
 
             Dim TimeStartMon As Short
-            Dim TimeStartWed As Short
-            Dim TimeStartFri As Short
             Dim TimeStartTue As Short
+            Dim TimeStartFri As Short
+            Dim TimeStartWed As Short
             Dim TimeStartThu As Short
             Dim TimeStartSat As Short
             Dim TimeStartSun As Short
 
             Dim TimeStartDateMon As DateTime
-            Dim TimeStartDateWed As DateTime
             Dim TimeStartDateTue As DateTime
+            Dim TimeStartDateWed As DateTime
             Dim TimeStartDateThu As DateTime
             Dim TimeStartDateFri As DateTime
             Dim TimeStartDateSat As DateTime
@@ -1118,24 +1118,23 @@ Public Class SchedLibClient
                             Return False
                         End If
 
-                        ' Fields 2 to 8 set the day values 1 to 7 in that order, using the names
-                        ' as they stand: field 3 gives TimeStartWed = 2 and field 4 gives
-                        ' TimeStartTue = 3. Each value is compared with Weekday(..., Monday), so
-                        ' field 2 always pairs with Monday and field 8 with Sunday.
+                        ' Fields 2 to 8 set the day values 1 to 7 in that order. Each value is
+                        ' compared with Weekday(..., Monday), so field 2 pairs with Monday and
+                        ' field 8 with Sunday.
                         If CStr(TempMinElements(2)) = VALUETRUE Then
                             TimeStartMon = 1
                         Else
                             TimeStartMon = 0
                         End If
                         If CStr(TempMinElements(3)) = VALUETRUE Then
-                            TimeStartWed = 2
-                        Else
-                            TimeStartWed = 0
-                        End If
-                        If CStr(TempMinElements(4)) = VALUETRUE Then
-                            TimeStartTue = 3
+                            TimeStartTue = 2
                         Else
                             TimeStartTue = 0
+                        End If
+                        If CStr(TempMinElements(4)) = VALUETRUE Then
+                            TimeStartWed = 3
+                        Else
+                            TimeStartWed = 0
                         End If
                         If CStr(TempMinElements(5)) = VALUETRUE Then
                             TimeStartThu = 4
@@ -1165,24 +1164,23 @@ Public Class SchedLibClient
                     TimeEndNow = DatePart(DateInterval.Second, TimePeriodEndDate) + DatePart(DateInterval.Minute, TimePeriodEndDate) * 60 + DatePart(DateInterval.Hour, TimePeriodEndDate) * 60 * 60
                     TimeScanNow = DatePart(DateInterval.Second, ScanTimeLocal) + DatePart(DateInterval.Minute, ScanTimeLocal) * 60 + DatePart(DateInterval.Hour, ScanTimeLocal) * 60 * 60
 
-                    ' Despite their names, the first value is scan minus start and the second is
-                    ' end minus scan. Both must be 0 or more, so a scan exactly on the start or
-                    ' the end second still counts as inside.
-                    TimeEndNowMinusStartNow = TimeScanNow - TimeStartNow
-                    TimeScanNowMinusEndNow = TimeEndNow - TimeScanNow
+                    ' Both must be 0 or more, so a scan exactly on the start or the end second
+                    ' still counts as inside.
+                    TimeScanNowMinusStartNow = TimeScanNow - TimeStartNow
+                    TimeEndNowMinusScanNow = TimeEndNow - TimeScanNow
 
                     lWeekDay = Weekday(ScanTimeLocal, FirstDayOfWeek.Monday)
                     ' The window matches only when the scan falls between start and end on the
                     ' same day. An entry whose end time is earlier than its start therefore never
                     ' matches. A flag of 0 never equals Weekday, which is 1 to 7 with Monday as 1,
                     ' so days that are switched off drop out.
-                    If ((TimeScanNowMinusEndNow > -1 And TimeEndNowMinusStartNow > -1 And lWeekDay = TimeStartMon) _
-                        Or (TimeScanNowMinusEndNow > -1 And TimeEndNowMinusStartNow > -1 And lWeekDay = TimeStartWed) _
-                        Or (TimeScanNowMinusEndNow > -1 And TimeEndNowMinusStartNow > -1 And lWeekDay = TimeStartTue) _
-                        Or (TimeScanNowMinusEndNow > -1 And TimeEndNowMinusStartNow > -1 And lWeekDay = TimeStartThu) _
-                        Or (TimeScanNowMinusEndNow > -1 And TimeEndNowMinusStartNow > -1 And lWeekDay = TimeStartFri) _
-                        Or (TimeScanNowMinusEndNow > -1 And TimeEndNowMinusStartNow > -1 And lWeekDay = TimeStartSat) _
-                        Or (TimeScanNowMinusEndNow > -1 And TimeEndNowMinusStartNow > -1 And lWeekDay = TimeStartSun)) Then
+                    If ((TimeEndNowMinusScanNow > -1 And TimeScanNowMinusStartNow > -1 And lWeekDay = TimeStartMon) _
+                        Or (TimeEndNowMinusScanNow > -1 And TimeScanNowMinusStartNow > -1 And lWeekDay = TimeStartTue) _
+                        Or (TimeEndNowMinusScanNow > -1 And TimeScanNowMinusStartNow > -1 And lWeekDay = TimeStartWed) _
+                        Or (TimeEndNowMinusScanNow > -1 And TimeScanNowMinusStartNow > -1 And lWeekDay = TimeStartThu) _
+                        Or (TimeEndNowMinusScanNow > -1 And TimeScanNowMinusStartNow > -1 And lWeekDay = TimeStartFri) _
+                        Or (TimeEndNowMinusScanNow > -1 And TimeScanNowMinusStartNow > -1 And lWeekDay = TimeStartSat) _
+                        Or (TimeEndNowMinusScanNow > -1 And TimeScanNowMinusStartNow > -1 And lWeekDay = TimeStartSun)) Then
                         resultTimePlanValid = True
                     Else
                         resultTimePlanValid = False
@@ -1201,8 +1199,8 @@ Public Class SchedLibClient
 
                         ' Each start date lies 1 to 6 days after the Monday start, in the same
                         ' order as the day values 2 to 7.
-                        TimeStartDateWed = DateAdd(DateInterval.Day, 1, TimeStartDateMon)
-                        TimeStartDateTue = DateAdd(DateInterval.Day, 2, TimeStartDateMon)
+                        TimeStartDateTue = DateAdd(DateInterval.Day, 1, TimeStartDateMon)
+                        TimeStartDateWed = DateAdd(DateInterval.Day, 2, TimeStartDateMon)
                         TimeStartDateThu = DateAdd(DateInterval.Day, 3, TimeStartDateMon)
                         TimeStartDateFri = DateAdd(DateInterval.Day, 4, TimeStartDateMon)
                         TimeStartDateSat = DateAdd(DateInterval.Day, 5, TimeStartDateMon)
@@ -1222,19 +1220,7 @@ Public Class SchedLibClient
                             ' Seconds left until the window ends today. For example, a window
                             ' 08:00:00-18:00:00 scanned at 17:00:00 gives 3600.
                             If resultTimePlanValid = True And lWeekDay = TimeStartMon Then
-                                TimeHowLongValid = TimeScanNowMinusEndNow
-                            End If
-                        End If
-                        If TimeStartWed > 0 Then
-                            If TimeStartDateWed < ScanTimeLocal Then
-                                TimeStartDateWed = DateAdd(DateInterval.Day, 7, TimeStartDateWed)
-                            End If
-                            lTemp = DateDiff(DateInterval.Second, ScanTimeLocal, TimeStartDateWed)
-                            If (lTemp > -1 And lTemp < lDifferenceNextTimeValidStartDate) Or lDifferenceNextTimeValidStartDate = -1 Then
-                                lDifferenceNextTimeValidStartDate = lTemp
-                            End If
-                            If resultTimePlanValid = True And lWeekDay = TimeStartWed Then
-                                TimeHowLongValid = TimeScanNowMinusEndNow
+                                TimeHowLongValid = TimeEndNowMinusScanNow
                             End If
                         End If
                         If TimeStartTue > 0 Then
@@ -1246,7 +1232,19 @@ Public Class SchedLibClient
                                 lDifferenceNextTimeValidStartDate = lTemp
                             End If
                             If resultTimePlanValid = True And lWeekDay = TimeStartTue Then
-                                TimeHowLongValid = TimeScanNowMinusEndNow
+                                TimeHowLongValid = TimeEndNowMinusScanNow
+                            End If
+                        End If
+                        If TimeStartWed > 0 Then
+                            If TimeStartDateWed < ScanTimeLocal Then
+                                TimeStartDateWed = DateAdd(DateInterval.Day, 7, TimeStartDateWed)
+                            End If
+                            lTemp = DateDiff(DateInterval.Second, ScanTimeLocal, TimeStartDateWed)
+                            If (lTemp > -1 And lTemp < lDifferenceNextTimeValidStartDate) Or lDifferenceNextTimeValidStartDate = -1 Then
+                                lDifferenceNextTimeValidStartDate = lTemp
+                            End If
+                            If resultTimePlanValid = True And lWeekDay = TimeStartWed Then
+                                TimeHowLongValid = TimeEndNowMinusScanNow
                             End If
                         End If
                         If TimeStartThu > 0 Then
@@ -1258,7 +1256,7 @@ Public Class SchedLibClient
                                 lDifferenceNextTimeValidStartDate = lTemp
                             End If
                             If resultTimePlanValid = True And lWeekDay = TimeStartThu Then
-                                TimeHowLongValid = TimeScanNowMinusEndNow
+                                TimeHowLongValid = TimeEndNowMinusScanNow
                             End If
                         End If
                         If TimeStartFri > 0 Then
@@ -1270,7 +1268,7 @@ Public Class SchedLibClient
                                 lDifferenceNextTimeValidStartDate = lTemp
                             End If
                             If resultTimePlanValid = True And lWeekDay = TimeStartFri Then
-                                TimeHowLongValid = TimeScanNowMinusEndNow
+                                TimeHowLongValid = TimeEndNowMinusScanNow
                             End If
                         End If
                         If TimeStartSat > 0 Then
@@ -1282,7 +1280,7 @@ Public Class SchedLibClient
                                 lDifferenceNextTimeValidStartDate = lTemp
                             End If
                             If resultTimePlanValid = True And lWeekDay = TimeStartSat Then
-                                TimeHowLongValid = TimeScanNowMinusEndNow
+                                TimeHowLongValid = TimeEndNowMinusScanNow
                             End If
                         End If
                         If TimeStartSun > 0 Then
@@ -1294,7 +1292,7 @@ Public Class SchedLibClient
                                 lDifferenceNextTimeValidStartDate = lTemp
                             End If
                             If resultTimePlanValid = True And lWeekDay = TimeStartSun Then
-                                TimeHowLongValid = TimeScanNowMinusEndNow
+                                TimeHowLongValid = TimeEndNowMinusScanNow
                             End If
                         End If
                     End If
