@@ -50,14 +50,14 @@ Public Module Win32
     Private PowerSavingModeGlobal As Boolean
     Private PowerDownSleepGlobal As Boolean
     Private PowerHeartbeatThread As Thread = Nothing
-    Private ReadPumpThread As Thread = Nothing
+    Private PowerTimeCheckThread As Thread = Nothing
     Private ReadOnly PowerHeartbeatLock As New Object
     Private nativeWaitHandleReadSocketGlobal As IntPtr = IntPtr.Zero
     Private PowerSleepWakeupThread As Thread = Nothing
-    Private ReadPumpSleepThread As Thread = Nothing
+    Private PowerSleepTimeCheckThread As Thread = Nothing
     Private nativeWaitHandleSleepWakeupGlobal As IntPtr = IntPtr.Zero
-    Private nativeWaitHandleReadPumpGlobal As IntPtr = IntPtr.Zero
-    Private nativeWaitHandleReadPumpAltGlobal As IntPtr = IntPtr.Zero
+    Private nativeWaitHandleDoItGlobal As IntPtr = IntPtr.Zero
+    Private nativeWaitHandleDoItAltGlobal As IntPtr = IntPtr.Zero
 
     Public ReadOnly VK_OFF As Byte = &HDF
     Public ReadOnly KEYEVENTF_KEYUP As Byte = &H2
@@ -160,14 +160,13 @@ Public Module Win32
                         End Try
                     End If
                 End If
-                ' Moves to the next handle; the Math.Max result is discarded.
-                Math.Max(Interlocked.Increment(index), index - 1)
+                index += 1
             Catch ex As Exception
                 Trace.WriteLine("Error retrieving to run " _
                 & " application. Error: " & ex.Message)
                 ' The buffer is freed and the failing handle skipped, so the loop goes on.
                 If pBuffer <> IntPtr.Zero Then Marshal.FreeHGlobal(pBuffer)
-                Interlocked.Increment(index)
+                index += 1
             End Try
         End While
         Return True
@@ -368,8 +367,6 @@ Public Module Win32
         Else
             If WaitTime < 11 Then
                 WaitTime = 11
-            Else
-                WaitTime = WaitTime
             End If
         End If
 
@@ -377,7 +374,7 @@ Public Module Win32
         Dim notificationThread As Thread = Nothing
         Dim execute_notification_Thread As Boolean = False
         Dim execute_notification_Time As DateTime = DateTime.Now()
-        Dim execute_notification_Timeout As New TimeSpan(0, 0, CType(WaitTime, Long))
+        Dim execute_notification_Timeout As New TimeSpan(0, 0, WaitTime)
         'must use absolute time!
         Dim execute_notification_DateTime As DateTime = execute_notification_Time.Add(execute_notification_Timeout)
         ' ToFileTime gives UTC, but CeRunAppAtTime takes local time, hence the conversion. With
@@ -407,8 +404,6 @@ Public Module Win32
         Else
             If WaitTime < 11 Then
                 WaitTime = 11
-            Else
-                WaitTime = WaitTime
             End If
         End If
 
@@ -418,7 +413,7 @@ Public Module Win32
         Dim notificationThread As Thread = Nothing
         Dim execute_notification_Thread As Boolean = False
         Dim execute_notification_Time As DateTime = DateTime.Now()
-        Dim execute_notification_Timeout As New TimeSpan(0, 0, CType(WaitTime, Long))
+        Dim execute_notification_Timeout As New TimeSpan(0, 0, WaitTime)
         '20061016 must use absolute time!
         Dim execute_notification_DateTime As DateTime = execute_notification_Time.Add(execute_notification_Timeout)
         Dim execute_notification_absolute_time As Int64 = execute_notification_DateTime.ToFileTime
@@ -457,7 +452,7 @@ Public Module Win32
         Dim notificationAppName As String = "POSTMSG_" & EventName
         Dim execute_notification_Thread As Boolean = False
         Dim execute_notification_Time As DateTime = DateTime.Now()
-        Dim execute_notification_Timeout As New TimeSpan(0, 0, CType(WaitTime, Long))
+        Dim execute_notification_Timeout As New TimeSpan(0, 0, WaitTime)
         '20061016 must use absolute time!
         Dim execute_notification_DateTime As DateTime = execute_notification_Time.Add(execute_notification_Timeout)
         Dim execute_notification_absolute_time As Int64 = execute_notification_DateTime.ToFileTime
@@ -487,13 +482,13 @@ Public Module Win32
                 Try
                     ' Waits for the previous state check to end before starting a new one; Nothing on
                     ' the first call raises and is ignored.
-                    ReadPumpThread.Join()
+                    PowerTimeCheckThread.Join()
                 Catch ex As Exception
                 End Try
 
-                ReadPumpThread = Nothing
-                ReadPumpThread = New Threading.Thread(AddressOf PowerSleepWakeupTimeCheck)
-                ReadPumpThread.Start()
+                PowerTimeCheckThread = Nothing
+                PowerTimeCheckThread = New Threading.Thread(AddressOf PowerSleepWakeupTimeCheck)
+                PowerTimeCheckThread.Start()
                 ' Registered only after both threads start; PowerSleepWakeupTimeCheck sleeps one
                 ' second before reading state, which leaves this call time to run before any suspend.
                 CeRunAppAtTime(notificationAppName, t)
@@ -548,11 +543,11 @@ Public Module Win32
     ''' </summary>
     Private Function PowerSleepWakeupTimeCheck() As Boolean
 
-        Dim ACnow As Byte, BattCurrentVar As Integer, CurrentSPSM1 As String, CurrentSPSM2 As Int32, CurrentSPSM3 As SystemPowerStates
+        Dim ACnow As Byte, BattCurrentVar As Integer, CurrentPowerStateMsg As String, CurrentPowerStateInt As Int32, CurrentPowerState As SystemPowerStates
         Dim ActiveCallCount As Integer
         Dim FullWarning As String
-        CurrentSPSM1 = String.Empty
-        CurrentSPSM2 = 0
+        CurrentPowerStateMsg = String.Empty
+        CurrentPowerStateInt = 0
         ActiveCallCount = 0
         FullWarning = SetupName & " " & " closing because allkeymail disabled."
         Thread.Sleep(1000)
@@ -560,16 +555,16 @@ Public Module Win32
             ' Any exception here leaves the defaults (empty state name, no call, AC status 0), and
             ' those lead to the suspend branch.
             GetPowerStatus(ACnow, BattCurrentVar)
-            GetCurrentPowerState(CurrentSPSM1, CurrentSPSM2, CurrentSPSM3)
+            GetCurrentPowerState(CurrentPowerStateMsg, CurrentPowerStateInt, CurrentPowerState)
             ActiveCallCount = SystemState.PhoneActiveCallCount
         Catch ex As Exception
 
         End Try
 
-        Trace.WriteLine("PowerSleepWakeupTimeCheck: ActiveCallCount: " & ActiveCallCount & " CurrentSPSM1:" & CurrentSPSM1 & " CurrentSPSM3: " & CurrentSPSM3.ToString & " CurrentSPSM2: " & CurrentSPSM2)
+        Trace.WriteLine("PowerSleepWakeupTimeCheck: ActiveCallCount: " & ActiveCallCount & " CurrentPowerStateMsg:" & CurrentPowerStateMsg & " CurrentPowerState: " & CurrentPowerState.ToString & " CurrentPowerStateInt: " & CurrentPowerStateInt)
         ' ACLineStatus is 0 off line, 1 on line and 255 unknown, so an unknown AC state also
         ' blocks suspend. State names are compared case-sensitively.
-        If CurrentSPSM1 = "USERIDLE" Or CurrentSPSM1 = "UNATTENDED" Or ActiveCallCount > 0 Or ACnow > 0 Then
+        If CurrentPowerStateMsg = "USERIDLE" Or CurrentPowerStateMsg = "UNATTENDED" Or ActiveCallCount > 0 Or ACnow > 0 Then
 
             Trace.WriteLine("PowerSleepWakeupTimeCheck:Current Power State is User Idle or an active call - not suspending.")
             PowerPolicyNotify(PPNMessage.PPN_UNATTENDEDMODE, 1)
@@ -594,11 +589,10 @@ Public Module Win32
             If (SchedLibClient.ReadThreadGlobalStop = False) And (SchedLibClient.ExecutePlanDoItInProcess = False) Then
                 Trace.WriteLine("PowerSleepWakeupTimeCheck: (ReadThreadGlobalStop = False) And (ExecutePlanDoItInProcess = False)")
                 If PowerSavingModeGlobal = False Then
-                    ' PowerSavingAlter False powers off through GWES; True asks for Suspend with
-                    ' 4096, which is POWER_FORCE in PowerRequirement.
+                    ' PowerSavingAlter False powers off through GWES; True forces a Suspend.
                     GwesPowerOffSystem()
                 Else
-                    SetSystemPowerState(Nothing, SystemPowerStates.Suspend, 4096)
+                    SetSystemPowerState(Nothing, SystemPowerStates.Suspend, PowerRequirement.POWER_FORCE)
                 End If
             Else
 
@@ -614,7 +608,7 @@ Public Module Win32
 
     ''' <summary>
     ''' The handle passed in becomes the wait event and is closed after it fires, here or in
-    ''' PowerSleepWakeupTimeCheck22, so the caller must not close it again.
+    ''' PowerSleepWakeupWaiting, so the caller must not close it again.
     ''' </summary>
     Public Function NotifyPowerSleepandWakeup(ByVal EventName As String, ByVal WaitTime As Long, ByVal Switcher As Boolean, ByVal CreateThread As Boolean, ByVal nativeWaitHandleReadSocket As IntPtr, ByVal PowerSavingAlter As Boolean) As Boolean
 
@@ -636,7 +630,7 @@ Public Module Win32
         Dim notificationAppName As String = "POSTMSG_" & EventName
         Dim execute_notification_Thread As Boolean = False
         Dim execute_notification_Time As DateTime = DateTime.Now()
-        Dim execute_notification_Timeout As New TimeSpan(0, 0, CType(WaitTime, Long))
+        Dim execute_notification_Timeout As New TimeSpan(0, 0, WaitTime)
         ''20061016 must use absolute time!
         Dim execute_notification_DateTime As DateTime = execute_notification_Time.Add(execute_notification_Timeout)
         Dim execute_notification_absolute_time As Int64 = execute_notification_DateTime.ToFileTime
@@ -648,7 +642,7 @@ Public Module Win32
         If CreateThread = True Then
             'DeviceWait thread monitors the application state
             Try
-                ' Releases a previous PowerSleepWakeupTimeCheck22 still waiting so Join returns;
+                ' Releases a previous PowerSleepWakeupWaiting still waiting so Join returns;
                 ' Nothing on the first call raises and is ignored.
                 PulseEvent(nativeWaitHandleSleepWakeupGlobal)
                 PowerSleepWakeupThread.Join()
@@ -658,17 +652,17 @@ Public Module Win32
             nativeWaitHandleSleepWakeupGlobal = nativeWaitHandleReadSocket
 
             PowerSleepWakeupThread = Nothing
-            PowerSleepWakeupThread = New Threading.Thread(AddressOf PowerSleepWakeupTimeCheck22)
+            PowerSleepWakeupThread = New Threading.Thread(AddressOf PowerSleepWakeupWaiting)
             PowerSleepWakeupThread.Start()
 
             Try
-                ReadPumpSleepThread.Join()
+                PowerSleepTimeCheckThread.Join()
             Catch ex As Exception
             End Try
 
-            ReadPumpSleepThread = Nothing
-            ReadPumpSleepThread = New Threading.Thread(AddressOf PowerSleepWakeupTimeCheck2)
-            ReadPumpSleepThread.Start()
+            PowerSleepTimeCheckThread = Nothing
+            PowerSleepTimeCheckThread = New Threading.Thread(AddressOf PowerSleepWakeupTimeCheckNoGuard)
+            PowerSleepTimeCheckThread.Start()
 
             CeRunAppAtTime(notificationAppName, t)
         Else
@@ -682,7 +676,7 @@ Public Module Win32
             PowerPolicyNotify(PPNMessage.PPN_UNATTENDEDMODE, CInt(PowerDownSleepGlobal))
         End If
     End Function
-    Private Function PowerSleepWakeupTimeCheck22() As Boolean
+    Private Function PowerSleepWakeupWaiting() As Boolean
 
         WaitForSingleObject(nativeWaitHandleSleepWakeupGlobal, -1)
         PulseEvent(nativeWaitHandleSleepWakeupGlobal)
@@ -707,27 +701,27 @@ Public Module Win32
     ''' Same state checks as PowerSleepWakeupTimeCheck but without the ReadThreadGlobalStop and
     ''' ExecutePlanDoItInProcess guards or the extra pause before suspending.
     ''' </summary>
-    Private Function PowerSleepWakeupTimeCheck2() As Boolean
-        Dim ACnow As Byte, BattCurrentVar As Integer, CurrentSPSM1 As String, CurrentSPSM2 As Int32, CurrentSPSM3 As SystemPowerStates
+    Private Function PowerSleepWakeupTimeCheckNoGuard() As Boolean
+        Dim ACnow As Byte, BattCurrentVar As Integer, CurrentPowerStateMsg As String, CurrentPowerStateInt As Int32, CurrentPowerState As SystemPowerStates
         Dim ActiveCallCount As Integer
-        CurrentSPSM1 = String.Empty
-        CurrentSPSM2 = 0
+        CurrentPowerStateMsg = String.Empty
+        CurrentPowerStateInt = 0
         ActiveCallCount = 0
         Thread.Sleep(1000)
         Try
             GetPowerStatus(ACnow, BattCurrentVar)
-            GetCurrentPowerState(CurrentSPSM1, CurrentSPSM2, CurrentSPSM3)
+            GetCurrentPowerState(CurrentPowerStateMsg, CurrentPowerStateInt, CurrentPowerState)
             ActiveCallCount = SystemState.PhoneActiveCallCount
         Catch ex As Exception
 
         End Try
 
-        If CurrentSPSM1 = "USERIDLE" Or CurrentSPSM1 = "UNATTENDED" Or ActiveCallCount > 0 Or ACnow > 0 Then
+        If CurrentPowerStateMsg = "USERIDLE" Or CurrentPowerStateMsg = "UNATTENDED" Or ActiveCallCount > 0 Or ACnow > 0 Then
 
-            Trace.WriteLine("PowerSleepWakeupTimeCheck2:Current Power State is User Idle or an active call - not suspending.")
+            Trace.WriteLine("PowerSleepWakeupTimeCheckNoGuard:Current Power State is User Idle or an active call - not suspending.")
             PowerPolicyNotify(PPNMessage.PPN_UNATTENDEDMODE, 1)
         Else
-            Trace.WriteLine("PowerSleepWakeupTimeCheck2:Attempting suspend from modified idle state")
+            Trace.WriteLine("PowerSleepWakeupTimeCheckNoGuard:Attempting suspend from modified idle state")
             If TraceSoundActive = True Then 'Modify Return Trace and/or Beep Switch
                 Dim soundPath As String
                 Dim basedir As String = NativeFuncs.GetApplicationDirectory
@@ -742,7 +736,7 @@ Public Module Win32
             If PowerSavingModeGlobal = False Then
                 GwesPowerOffSystem()
             Else
-                SetSystemPowerState(Nothing, SystemPowerStates.Suspend, 4096)
+                SetSystemPowerState(Nothing, SystemPowerStates.Suspend, PowerRequirement.POWER_FORCE)
             End If
 
         End If
@@ -772,7 +766,7 @@ Public Module Win32
         Dim execute_notification_Time As DateTime = DateTime.Now()
         ' Wake time is WaitTimeDoIt seconds from now while the power-off comes after 2 seconds;
         ' with 30 the device is down for about 28 seconds.
-        Dim execute_notification_Timeout As New TimeSpan(0, 0, CType(WaitTimeDoIt, Long))
+        Dim execute_notification_Timeout As New TimeSpan(0, 0, WaitTimeDoIt)
         ''20061016 must use absolute time!
         Dim execute_notification_DateTime As DateTime = execute_notification_Time.Add(execute_notification_Timeout)
         Dim execute_notification_absolute_time As Int64 = execute_notification_DateTime.ToFileTime
@@ -785,22 +779,21 @@ Public Module Win32
         notificationThread = Nothing
         notificationThread2 = Nothing
         notificationThread3 = Nothing
-        Dim notificationThreadStart3 As New ThreadStart(AddressOf PowerSleepWakeupTimeCheck3)
+        Dim notificationThreadStart3 As New ThreadStart(AddressOf PowerOffAfterPause)
         notificationThread3 = New Threading.Thread(notificationThreadStart3)
         notificationThread3.Start()
 
-        nativeWaitHandleReadPumpGlobal = CreateEvent(0, 0, 0, EventName)
+        nativeWaitHandleDoItGlobal = CreateEvent(0, 0, 0, EventName)
         CeRunAppAtTime(notificationAppName, t)
         ' ReadSocketGlobalSender is True exactly while this call is blocked on the event.
         SchedLibClient.ReadSocketGlobalSender = True
-        WaitForSingleObject(nativeWaitHandleReadPumpGlobal, -1)
-        CloseHandle(nativeWaitHandleReadPumpGlobal)
-        ' 4096 is POWER_FORCE.
-        SetSystemPowerState(Nothing, SystemPowerStates.On, 4096)
+        WaitForSingleObject(nativeWaitHandleDoItGlobal, -1)
+        CloseHandle(nativeWaitHandleDoItGlobal)
+        SetSystemPowerState(Nothing, SystemPowerStates.On, PowerRequirement.POWER_FORCE)
         SchedLibClient.ReadSocketGlobalSender = False
 
     End Function
-    Private Function PowerSleepWakeupTimeCheck3() As Boolean
+    Private Function PowerOffAfterPause() As Boolean
         ' ReadPumpGlobalSender stays True from before the 2 second pause until GwesPowerOffSystem
         ' returns.
         SchedLibClient.ReadPumpGlobalSender = True
@@ -829,7 +822,7 @@ Public Module Win32
         Dim execute_notification_Timeout As New TimeSpan(0, 0, 12)
         ''20061016 must use absolute time!
         Dim execute_notification_DateTime As DateTime = execute_notification_Time.Add(execute_notification_Timeout)
-        ' The wake notification is set 12 seconds ahead, while PowerSleepWakeupTimeCheck4 suspends
+        ' The wake notification is set 12 seconds ahead, while SuspendAfterPause suspends
         ' after 2 seconds, so the device stays down for about 10 seconds.
         Dim execute_notification_absolute_time As Int64 = execute_notification_DateTime.ToFileTime
         Dim execute_notification_local_time As Int64 = 0
@@ -842,15 +835,15 @@ Public Module Win32
         notificationThread3 = Nothing
         notificationThread4 = Nothing
 
-        Dim notificationThreadStart4 As New ThreadStart(AddressOf PowerSleepWakeupTimeCheck4)
+        Dim notificationThreadStart4 As New ThreadStart(AddressOf SuspendAfterPause)
         notificationThread4 = New Threading.Thread(notificationThreadStart4)
         notificationThread4.Start()
 
-        nativeWaitHandleReadPumpAltGlobal = CreateEvent(0, 0, 0, CType(EventName, String))
+        nativeWaitHandleDoItAltGlobal = CreateEvent(0, 0, 0, CType(EventName, String))
         CeRunAppAtTime(notificationAppName, t)
-        WaitForSingleObject(nativeWaitHandleReadPumpAltGlobal, -1)
-        CloseHandle(nativeWaitHandleReadPumpAltGlobal)
-        SetSystemPowerState(Nothing, SystemPowerStates.On, 4096)
+        WaitForSingleObject(nativeWaitHandleDoItAltGlobal, -1)
+        CloseHandle(nativeWaitHandleDoItAltGlobal)
+        SetSystemPowerState(Nothing, SystemPowerStates.On, PowerRequirement.POWER_FORCE)
         If ExecError = True Then
             SchedLibClient.ExecuteTaskKillGlobalSender = True
             Return finalstalltime
@@ -860,9 +853,9 @@ Public Module Win32
         End If
 
     End Function
-    Private Function PowerSleepWakeupTimeCheck4() As Boolean
+    Private Function SuspendAfterPause() As Boolean
         Thread.Sleep(2000)
-        SetSystemPowerState(Nothing, SystemPowerStates.Suspend, 4096)
+        SetSystemPowerState(Nothing, SystemPowerStates.Suspend, PowerRequirement.POWER_FORCE)
 
         Return True
     End Function
