@@ -19,7 +19,7 @@ Public Class Tapi
     ''' </summary>
     Public Shared Sub GetPhoneInfo(ByRef Imsi As String, ByRef Imei As String)
         Dim hLine As IntPtr
-        Dim m_hLineApp As IntPtr
+        Dim hLineApp As IntPtr
         Dim dwNumDevs As Integer
         Dim dwAPIVersion As Integer
         Dim dwAPILowVersion As Integer
@@ -34,19 +34,19 @@ Public Class Tapi
         initializeExParams.hCompletionPort = IntPtr.Zero
         Dim dwAppVersion As Integer = &H20000
 
-        Dim result As Integer = TapiFunc.lineInitializeEx(m_hLineApp, IntPtr.Zero, IntPtr.Zero, Nothing, dwNumDevs, dwAppVersion, initializeExParams)
+        Dim result As Integer = TapiFunc.lineInitializeEx(hLineApp, IntPtr.Zero, IntPtr.Zero, Nothing, dwNumDevs, dwAppVersion, initializeExParams)
         If result <> 0 Then Throw New ApplicationException([String].Format("lineInitializeEx failed, result was {0}", result.ToString()))
 
         dwAPILowVersion = &H10004
         dwAPIHightVersion = &H20000
 
         ' The version agreed here is written to dwAPIVersion and is the one passed to lineOpen.
-        result = TapiFunc.lineNegotiateAPIVersion(m_hLineApp, 0, dwAPILowVersion, dwAPIHightVersion, dwAPIVersion, lineExtensionId)
+        result = TapiFunc.lineNegotiateAPIVersion(hLineApp, 0, dwAPILowVersion, dwAPIHightVersion, dwAPIVersion, lineExtensionId)
         If result <> 0 Then Throw New ApplicationException([String].Format("lineNegotiateAPIVersion failed, result was {0}", result.ToString()))
 
         ' open the line
         hLine = IntPtr.Zero
-        result = TapiFunc.lineOpen(m_hLineApp, 0, hLine, dwAPIVersion, 0, IntPtr.Zero, 2, 4, IntPtr.Zero)
+        result = TapiFunc.lineOpen(hLineApp, 0, hLine, dwAPIVersion, 0, IntPtr.Zero, 2, 4, IntPtr.Zero)
         If result <> 0 Then Throw New ApplicationException([String].Format("lineNegotiateAPIVersion failed, result was {0}", result.ToString()))
         ' Two-pass read. The first call gets a buffer of only the fixed structure size, with that
         ' size written into its first four bytes.
@@ -56,9 +56,8 @@ Public Class Tapi
         Dim cpt As Integer = 0
         While (cpt < pTotalStructSize.Length)
             data(cpt) = pTotalStructSize(cpt)
-            ' Interlocked.Increment has already raised cpt when cpt - 1 is evaluated, so Math.Max
-            ' yields the new cpt. The loop copies exactly the four bytes of the size.
-            cpt = Math.Max(Threading.Interlocked.Increment(cpt), cpt - 1)
+            ' The loop copies exactly the four bytes of the size.
+            cpt += 1
         End While
         result = TapiFunc.lineGetGeneralInfo(hLine, data)
         ' Only bytes 4-7 of the first reply are used: the size the full reply needs. If they are
@@ -69,34 +68,34 @@ Public Class Tapi
         cpt = 0
         While (cpt < pTotalStructSize.Length)
             data(cpt) = pTotalStructSize(cpt)
-            cpt = Math.Max(Threading.Interlocked.Increment(cpt), cpt - 1)
+            cpt += 1
         End While
         result = TapiFunc.lineGetGeneralInfo(hLine, data)
         If result <> 0 Then
             Throw New ApplicationException(result.ToString())
         End If
         ' Recuperation du GPRS info
-        Dim dwNeededSize As Integer
-        Dim dwStringFormat As Integer
+        Dim dwStringSize As Integer
+        Dim dwStringOffset As Integer
         ' GetString(bytes, index, count) uses the Int32 at byte 44 as the byte count and the one
         ' at byte 48 as the byte offset into data: the subscriber number.
-        dwNeededSize = BitConverter.ToInt32(data, 44)
-        dwStringFormat = BitConverter.ToInt32(data, 48)
+        dwStringSize = BitConverter.ToInt32(data, 44)
+        dwStringOffset = BitConverter.ToInt32(data, 48)
 
-        Imsi = System.Text.Encoding.Unicode.GetString(data, dwStringFormat, dwNeededSize)
+        Imsi = System.Text.Encoding.Unicode.GetString(data, dwStringOffset, dwStringSize)
         ' Keeps the text up to the first NUL, or all of it when there is none.
         If Imsi.IndexOf(Chr(0)) >= 0 Then Imsi = Imsi.Substring(0, Imsi.IndexOf(Chr(0)))
 
         ' Same count/offset layout, read from bytes 36 and 40: the serial number.
-        dwNeededSize = BitConverter.ToInt32(data, 36)
-        dwStringFormat = BitConverter.ToInt32(data, 40)
-        Imei = System.Text.Encoding.Unicode.GetString(data, dwStringFormat, dwNeededSize)
+        dwStringSize = BitConverter.ToInt32(data, 36)
+        dwStringOffset = BitConverter.ToInt32(data, 40)
+        Imei = System.Text.Encoding.Unicode.GetString(data, dwStringOffset, dwStringSize)
         If Imei.IndexOf(Chr(0)) >= 0 Then Imei = Imei.Substring(0, Imei.IndexOf(Chr(0)))
 
         ' The line is closed before the TAPI instance that opened it is shut down. Neither result
         ' is checked.
         result = TapiFunc.lineClose(hLine)
-        result = TapiFunc.lineShutdown(m_hLineApp)
+        result = TapiFunc.lineShutdown(hLineApp)
 
         ' Each call also sets these shared fields on SchedLibClient.
         SchedLibClient.GPRSDriver_UID_WM5 = 316918064
@@ -111,7 +110,7 @@ Public Class Tapi
     ''' </summary>
     Public Shared Sub GetGPRSInfo(ByRef G2Id As String, ByRef G3Id As String)
         Dim hLine As IntPtr
-        Dim m_hLineApp As IntPtr
+        Dim hLineApp As IntPtr
         Dim dwNumDevs As Integer
         Dim dwAPIVersion As Integer
         Dim dwAPILowVersion As Integer
@@ -125,18 +124,18 @@ Public Class Tapi
         initializeExParams.hCompletionPort = IntPtr.Zero
         Dim dwAppVersion As Integer = &H20000
 
-        Dim result As Integer = TapiFunc.lineInitializeEx(m_hLineApp, IntPtr.Zero, IntPtr.Zero, Nothing, dwNumDevs, dwAppVersion, initializeExParams)
+        Dim result As Integer = TapiFunc.lineInitializeEx(hLineApp, IntPtr.Zero, IntPtr.Zero, Nothing, dwNumDevs, dwAppVersion, initializeExParams)
         If result <> 0 Then Throw New ApplicationException([String].Format("lineInitializeEx failed, result was {0}", result.ToString()))
 
         dwAPILowVersion = &H10004
         dwAPIHightVersion = &H20000
 
-        result = TapiFunc.lineNegotiateAPIVersion(m_hLineApp, 0, dwAPILowVersion, dwAPIHightVersion, dwAPIVersion, lineExtensionId)
+        result = TapiFunc.lineNegotiateAPIVersion(hLineApp, 0, dwAPILowVersion, dwAPIHightVersion, dwAPIVersion, lineExtensionId)
         If result <> 0 Then Throw New ApplicationException([String].Format("lineNegotiateAPIVersion failed, result was {0}", result.ToString()))
 
         ' open the line
         hLine = IntPtr.Zero
-        result = TapiFunc.lineOpen(m_hLineApp, 0, hLine, dwAPIVersion, 0, IntPtr.Zero, 2, 4, IntPtr.Zero)
+        result = TapiFunc.lineOpen(hLineApp, 0, hLine, dwAPIVersion, 0, IntPtr.Zero, 2, 4, IntPtr.Zero)
         If result <> 0 Then Throw New ApplicationException([String].Format("lineNegotiateAPIVersion failed, result was {0}", result.ToString()))
         Dim sizeStruct As Integer = Marshal.SizeOf(New LINEGENERALINFO())
         Dim data As Byte() = New Byte(sizeStruct - 1) {}
@@ -144,7 +143,7 @@ Public Class Tapi
         Dim cpt As Integer = 0
         While (cpt < pTotalStructSize.Length)
             data(cpt) = pTotalStructSize(cpt)
-            cpt = Math.Max(Threading.Interlocked.Increment(cpt), cpt - 1)
+            cpt += 1
         End While
         result = TapiFunc.lineGetGeneralInfo(hLine, data)
         Dim pTotalNeededSize As Integer = BitConverter.ToInt32(data, 4)
@@ -153,29 +152,29 @@ Public Class Tapi
         cpt = 0
         While (cpt < pTotalStructSize.Length)
             data(cpt) = pTotalStructSize(cpt)
-            cpt = Math.Max(Threading.Interlocked.Increment(cpt), cpt - 1)
+            cpt += 1
         End While
         result = TapiFunc.lineGetGeneralInfo(hLine, data)
         If result <> 0 Then
             Throw New ApplicationException(result.ToString())
         End If
         ' Recuperation du GPRS info
-        Dim dwNeededSize As Integer
-        Dim dwStringFormat As Integer
-        dwNeededSize = BitConverter.ToInt32(data, 36)
-        dwStringFormat = BitConverter.ToInt32(data, 40)
+        Dim dwStringSize As Integer
+        Dim dwStringOffset As Integer
+        dwStringSize = BitConverter.ToInt32(data, 36)
+        dwStringOffset = BitConverter.ToInt32(data, 40)
 
-        G2Id = System.Text.Encoding.Unicode.GetString(data, dwStringFormat, dwNeededSize)
+        G2Id = System.Text.Encoding.Unicode.GetString(data, dwStringOffset, dwStringSize)
         If G2Id.IndexOf(Chr(0)) >= 0 Then G2Id = G2Id.Substring(0, G2Id.IndexOf(Chr(0)))
 
 
-        dwNeededSize = BitConverter.ToInt32(data, 44)
-        dwStringFormat = BitConverter.ToInt32(data, 48)
-        G3Id = System.Text.Encoding.Unicode.GetString(data, dwStringFormat, dwNeededSize)
+        dwStringSize = BitConverter.ToInt32(data, 44)
+        dwStringOffset = BitConverter.ToInt32(data, 48)
+        G3Id = System.Text.Encoding.Unicode.GetString(data, dwStringOffset, dwStringSize)
         If G3Id.IndexOf(Chr(0)) >= 0 Then G3Id = G3Id.Substring(0, G3Id.IndexOf(Chr(0)))
 
         result = TapiFunc.lineClose(hLine)
-        result = TapiFunc.lineShutdown(m_hLineApp)
+        result = TapiFunc.lineShutdown(hLineApp)
 
         SchedLibClient.GPRSDriver_UID_WM5 = 316918064
         SchedLibClient.GPRSDriver_UID_WM6 = 316978512
@@ -186,11 +185,11 @@ Public Class Tapi
     ''' Returns "UNKNOWN" when SystemParametersInfo returns 0 or throws.
     ''' </summary>
     Public Shared Function GetPlatformName() As String
-        Const SPI_RESERVE01 As Int32 = 257
+        Const SPI_GETPLATFORMTYPE As Int32 = 257
         Try
             Dim OSName As New System.Text.StringBuilder(256)
             ' The 256-character capacity is passed as the buffer length.
-            Dim slen As Integer = SystemParametersInfo(SPI_RESERVE01, OSName.Capacity, OSName, 0)
+            Dim slen As Integer = SystemParametersInfo(SPI_GETPLATFORMTYPE, OSName.Capacity, OSName, 0)
             If slen <> 0 Then Return OSName.ToString
         Catch
         End Try

@@ -10,7 +10,7 @@ Public Class TapiFunc
     ''' </summary>
     Public Shared Function TapiModInfo() As Int64
         Dim hLine As IntPtr
-        Dim m_hLineApp As IntPtr
+        Dim hLineApp As IntPtr
         Dim dwNumDevs As Integer
         Dim dwAPIVersion As Integer
         Dim dwAPILowVersion As Integer
@@ -24,18 +24,18 @@ Public Class TapiFunc
         initializeExParams.hCompletionPort = IntPtr.Zero
         Dim dwAppVersion As Integer = &H20000
 
-        Dim result As Integer = TapiFunc.lineInitializeEx(m_hLineApp, IntPtr.Zero, IntPtr.Zero, Nothing, dwNumDevs, dwAppVersion, initializeExParams)
+        Dim result As Integer = TapiFunc.lineInitializeEx(hLineApp, IntPtr.Zero, IntPtr.Zero, Nothing, dwNumDevs, dwAppVersion, initializeExParams)
         If result <> 0 Then Throw New ApplicationException([String].Format("lineInitializeEx failed, result was {0}", result.ToString()))
 
         dwAPILowVersion = &H10004
         dwAPIHightVersion = &H20000
 
-        result = TapiFunc.lineNegotiateAPIVersion(m_hLineApp, 0, dwAPILowVersion, dwAPIHightVersion, dwAPIVersion, lineExtensionId)
+        result = TapiFunc.lineNegotiateAPIVersion(hLineApp, 0, dwAPILowVersion, dwAPIHightVersion, dwAPIVersion, lineExtensionId)
         If result <> 0 Then Throw New ApplicationException([String].Format("lineNegotiateAPIVersion failed, result was {0}", result.ToString()))
 
         ' open the line
         hLine = IntPtr.Zero
-        result = TapiFunc.lineOpen(m_hLineApp, 0, hLine, dwAPIVersion, 0, IntPtr.Zero, 2, 4, IntPtr.Zero)
+        result = TapiFunc.lineOpen(hLineApp, 0, hLine, dwAPIVersion, 0, IntPtr.Zero, 2, 4, IntPtr.Zero)
         If result <> 0 Then Throw New ApplicationException([String].Format("lineOpen failed, result was {0}", result.ToString()))
         Dim sizeStruct As Integer = Marshal.SizeOf(New LINEGENERALINFO())
         Dim data As Byte() = New Byte(sizeStruct - 1) {}
@@ -43,7 +43,7 @@ Public Class TapiFunc
         Dim cpt As Integer = 0
         While (cpt < pTotalStructSize.Length)
             data(cpt) = pTotalStructSize(cpt)
-            cpt = Math.Max(Threading.Interlocked.Increment(cpt), cpt - 1)
+            cpt += 1
         End While
         result = TapiFunc.lineGetGeneralInfo(hLine, data)
         If result <> 0 Then Throw New ApplicationException(result.ToString())
@@ -53,21 +53,21 @@ Public Class TapiFunc
         cpt = 0
         While (cpt < pTotalStructSize.Length)
             data(cpt) = pTotalStructSize(cpt)
-            cpt = Math.Max(Threading.Interlocked.Increment(cpt), cpt - 1)
+            cpt += 1
         End While
         result = TapiFunc.lineGetGeneralInfo(hLine, data)
         If result <> 0 Then
             Throw New ApplicationException(result.ToString())
         End If
-        Dim dwNeededSize As Integer
-        Dim dwStringFormat As Integer
+        Dim dwStringSize As Integer
+        Dim dwStringOffset As Integer
         Dim strGprsInfo As String
-        dwNeededSize = BitConverter.ToInt32(data, 44)
-        dwStringFormat = BitConverter.ToInt32(data, 48)
-        strGprsInfo = System.Text.Encoding.Unicode.GetString(data, dwStringFormat, dwNeededSize)
+        dwStringSize = BitConverter.ToInt32(data, 44)
+        dwStringOffset = BitConverter.ToInt32(data, 48)
+        strGprsInfo = System.Text.Encoding.Unicode.GetString(data, dwStringOffset, dwStringSize)
         If strGprsInfo.IndexOf(Chr(0)) >= 0 Then strGprsInfo = strGprsInfo.Substring(0, strGprsInfo.IndexOf(Chr(0)))
         result = TapiFunc.lineClose(hLine)
-        result = TapiFunc.lineShutdown(m_hLineApp)
+        result = TapiFunc.lineShutdown(hLineApp)
 
         ' CLng throws InvalidCastException when the string is not numeric, for example when it is
         ' empty.
@@ -81,7 +81,7 @@ Public Class TapiFunc
     ''' </summary>
     <DllImport("coredll", EntryPoint:="lineInitializeEx")> _
     Public Shared Function lineInitializeEx( _
-  ByRef lpm_hLineApp As IntPtr, _
+  ByRef lphLineApp As IntPtr, _
   ByVal hInstance As IntPtr, _
   ByVal lpfnCallback As IntPtr, _
   ByVal lpszFriendlyAppName As String, _
@@ -92,7 +92,7 @@ Public Class TapiFunc
 
     <DllImport("coredll", EntryPoint:="lineOpen")> _
     Public Shared Function lineOpen( _
-  ByVal m_hLineApp As IntPtr, _
+  ByVal hLineApp As IntPtr, _
   ByVal dwDeviceID As Integer, _
   ByRef lphLine As IntPtr, _
   ByVal dwAPIVersion As Integer, _
@@ -105,7 +105,7 @@ Public Class TapiFunc
 
     <DllImport("coredll", EntryPoint:="lineNegotiateAPIVersion")> _
     Public Shared Function lineNegotiateAPIVersion( _
-  ByVal m_hLineApp As IntPtr, _
+  ByVal hLineApp As IntPtr, _
   ByVal dwDeviceID As Integer, _
   ByVal dwAPILowVersion As Integer, _
   ByVal dwAPIHighVersion As Integer, _
@@ -143,7 +143,7 @@ Public Class TapiFunc
     ''' </summary>
     <DllImport("coredll", EntryPoint:="lineShutdown")> _
     Public Shared Function lineShutdown( _
-  ByVal m_hLineApp As IntPtr) As Integer
+  ByVal hLineApp As IntPtr) As Integer
     End Function
 
 End Class
