@@ -239,8 +239,8 @@ Public Class SchedLibClient
     Public Shared nativeWaitHandlePowerHeartbeatWaiting As Object = IntPtr.Zero
 
     ''' <summary>
-    ''' Reads from the socket in receive calls that each wait up to lSleepmsec seconds. It stops on
-    ''' data, on a socket error, on a stop flag, on lost network or when the RefreshSocketRead
+    ''' Reads from the socket in receive calls that each wait up to lRecvTimeoutSeconds seconds. It
+    ''' stops on data, on a socket error, on a stop flag, on lost network or when the RefreshSocketRead
     ''' budget runs out. The data read is left in m_ReadBuffer. At the end it pulses the heartbeat
     ''' and done events so Connect and the heartbeat thread can continue.
     ''' </summary>
@@ -268,17 +268,17 @@ Public Class SchedLibClient
             Dim lReadThread_Timeout_Seconds As Integer = m_RefreshSocketRead
             ' Passed as the timeout-seconds argument and also subtracted from the second budget on
             ' each pass. RefreshSocketRead = 600 therefore allows at most 120 receive calls.
-            Dim lSleepmsec As Integer = 5
+            Dim lRecvTimeoutSeconds As Integer = 5
             Dim lReadthread_readcount As Integer = 0
 
             m_ReadThreadStop = False
             ReadThreadGlobalStop = False
 
             'get current time
-            Dim m_readthread_start As System.DateTime
+            Dim lReadThreadDeadline As System.DateTime
             ' A wall-clock deadline that also ends the loop when the receive calls return faster
             ' or slower than their timeout.
-            m_readthread_start = DateAdd(DateInterval.Second, lReadThread_Timeout_Seconds, Now())
+            lReadThreadDeadline = DateAdd(DateInterval.Second, lReadThread_Timeout_Seconds, Now())
 
             ' Seconds since 1 Jan 2010. The value is stored shared so Connect can compare it with
             ' the GPRSDriver_UID values.
@@ -294,18 +294,18 @@ Public Class SchedLibClient
 
             ' ReadThreadGlobalStop is Shared, so data arriving on any client instance also ends
             ' this loop.
-            While Not ReadThreadGlobalStop And Not m_ReadThreadStop And NETWORKCONNECTIONUP And lReadThread_Timeout_Seconds > 0 And m_readthread_start > Now()
+            While Not ReadThreadGlobalStop And Not m_ReadThreadStop And NETWORKCONNECTIONUP And lReadThread_Timeout_Seconds > 0 And lReadThreadDeadline > Now()
                 lReadthread_readcount = lReadthread_readcount + 1
                 Try
                     If m_PortSSL = True Then
                         Try
-                            m_readsocketvalid_int = sslrecv(m_Socket, lReadBuffer, lSleepmsec, m_readsockerror_int, lNrBytesRead)
+                            m_readsocketvalid_int = sslrecv(m_Socket, lReadBuffer, lRecvTimeoutSeconds, m_readsockerror_int, lNrBytesRead)
                         Catch ex As Exception
                             m_readsocketvalid_int = -1
                         End Try
                     Else
                         Try
-                            m_readsocketvalid_int = PLAINrecv(m_Socket, lReadBuffer, lSleepmsec, m_readsockerror_int, lNrBytesRead)
+                            m_readsocketvalid_int = PLAINrecv(m_Socket, lReadBuffer, lRecvTimeoutSeconds, m_readsockerror_int, lNrBytesRead)
                         Catch ex As Exception
                             m_readsocketvalid_int = -1
                         End Try
@@ -345,7 +345,7 @@ Public Class SchedLibClient
                     End If
                 End If
 
-                lReadThread_Timeout_Seconds = lReadThread_Timeout_Seconds - lSleepmsec
+                lReadThread_Timeout_Seconds = lReadThread_Timeout_Seconds - lRecvTimeoutSeconds
             End While
 
             ' True whenever the shared stop flag is set, which includes data received by this
@@ -540,8 +540,8 @@ Public Class SchedLibClient
                         ByVal pAppSettingsScheduler As AppSettingsScheduler)
         Dim m_MailEventActual As Long
         Dim lReadStart As DateTime
-        Dim lError As Long
-        Dim lres2 As Long
+        Dim lSecondsToNextValid As Long
+        Dim lSecondsValid As Long
 
         m_Username = pUserName
         m_Password = pPassword
@@ -551,7 +551,7 @@ Public Class SchedLibClient
         m_MailboxEmailEXISTSDiff = pMailboxEmailEXISTSDiff
         m_MailboxUIDNEXT = pMailboxEmailUIDNEXT
 
-        Dim m_ReadMailThread As Threading.Thread
+        Dim lHeartbeatThread As Threading.Thread
         Dim m_ReadThread As Threading.Thread
         Dim lIdleStart As DateTime
 
@@ -563,18 +563,18 @@ Public Class SchedLibClient
         ' Main Import routine
         Trace.WriteLine("SchedLibClient:Connect " + m_MailboxName + " start")
         Dim lRes As Boolean
-        ' lres2 receives the seconds left in the current time window, or -1 when no plan is
-        ' active.
-        lRes = TimeCheckingValid(True, pAppSettingsScheduler, Now(), lError, lres2)
+        ' lSecondsValid receives the seconds left in the current time window, or -1 when no plan
+        ' is active.
+        lRes = TimeCheckingValid(True, pAppSettingsScheduler, Now(), lSecondsToNextValid, lSecondsValid)
 
         ' With no active plan, the connection is allowed for 86400*10 = 864000 seconds (10 days)
         ' before being rechecked.
-        If lRes = True And lres2 = -1 Then
-            lres2 = 86400 * 10
+        If lRes = True And lSecondsValid = -1 Then
+            lSecondsValid = 86400 * 10
         End If
 
         Dim lConnectionValidUntil As DateTime
-        lConnectionValidUntil = DateAdd(DateInterval.Second, lres2, Now())
+        lConnectionValidUntil = DateAdd(DateInterval.Second, lSecondsValid, Now())
 
         Dim lMemoryFileName As String = Win32.SetupName & "\mail" & pMailboxName
         ' Opens the socket and sends the login. The synchronous ReadThread call below collects the
@@ -584,7 +584,7 @@ Public Class SchedLibClient
         ReadThread()
 
         Dim lDateStarted As DateTime = Now()
-        m_ReadMailThread = Nothing
+        lHeartbeatThread = Nothing
         m_ReadThread = Nothing
 
         While True
@@ -601,15 +601,15 @@ Public Class SchedLibClient
                     Exit While
                 End If
                 'connection timeout reached:
-                lRes = TimeCheckingValid(True, pAppSettingsScheduler, Now(), lError, lres2)
-                If lRes = True And lres2 = -1 Then
-                    lres2 = 86400 * 100
+                lRes = TimeCheckingValid(True, pAppSettingsScheduler, Now(), lSecondsToNextValid, lSecondsValid)
+                If lRes = True And lSecondsValid = -1 Then
+                    lSecondsValid = 86400 * 100
                 End If
                 ' The deadline moves forward only while the plan is still valid. Otherwise the
                 ' next check ends the session.
                 If lRes = True Then
                     'only reset if time still valid
-                    lConnectionValidUntil = DateAdd(DateInterval.Second, lres2, Now())
+                    lConnectionValidUntil = DateAdd(DateInterval.Second, lSecondsValid, Now())
                 End If
 
                 If lConnectionValidUntil < Now() Then
@@ -620,7 +620,7 @@ Public Class SchedLibClient
                 End If
             End If
 
-            Dim m_Connect_ReadPump As System.Threading.ThreadStart
+            Dim lHeartbeatThreadStart As System.Threading.ThreadStart
             Dim m_ReadThreadStart As System.Threading.ThreadStart
 
             Trace.WriteLine("SchedLibClient:Connect Start of Loop:" & m_MailEventActual & ", Mailbox:" & m_MailboxName & ", Connection Still Valid:" & lConnectionValidUntil & ", loop running")
@@ -655,22 +655,22 @@ Public Class SchedLibClient
                 nativeWaitHandleIMAPIDLE = Win32.CreateEvent(0, 0, 0, "ReadThread" & m_MailboxName)
 
                 ' In power-saving mode the previous heartbeat thread is released and joined before
-                ' a new one starts. On the first pass m_ReadMailThread is Nothing, so Join throws
+                ' a new one starts. On the first pass lHeartbeatThread is Nothing, so Join throws
                 ' and the empty Catch ignores it.
                 If m_RefreshSocketReadPowersaving = True Then
                     Try
                         'this is the event signalling end of idle & release of POWER call
                         Win32.PulseEvent(nativeWaitHandlePowerHeartbeatWaiting)
-                        m_ReadMailThread.Join()
+                        lHeartbeatThread.Join()
                     Catch ex As Exception
                     End Try
 
-                    m_ReadMailThread = Nothing
+                    lHeartbeatThread = Nothing
 
-                    m_Connect_ReadPump = AddressOf UnsignalHeartBeat
+                    lHeartbeatThreadStart = AddressOf UnsignalHeartBeat
 
-                    m_ReadMailThread = New Threading.Thread(m_Connect_ReadPump)
-                    m_ReadMailThread.Start()
+                    lHeartbeatThread = New Threading.Thread(lHeartbeatThreadStart)
+                    lHeartbeatThread.Start()
                 End If
 
                 lReadStart = Now()
@@ -702,7 +702,7 @@ Public Class SchedLibClient
                     Trace.WriteLine("SchedLibClient:Connect (no idle cmd) Pulse SchedLibClient Waiting Event for Wheel 1")
                     Win32.PulseEvent(nativeWaitHandlePowerHeartbeatWaiting)
                     Trace.WriteLine("SchedLibClient:Connect (no idle cmd) Pulsed SchedLibClient Waiting Event for Wheel 1")
-                    m_ReadMailThread.Join()
+                    lHeartbeatThread.Join()
                     Trace.WriteLine("SchedLibClient:Connect (no idle cmd) Joined Wheel 1")
                 Catch ex As Exception
                     Trace.WriteLine("SchedLibClient:Connect Exception 1: " + ex.Message)
@@ -802,7 +802,7 @@ Public Class SchedLibClient
 
                 Try
                     Win32.PulseEvent(nativeWaitHandlePowerHeartbeatWaiting)
-                    m_ReadMailThread.Join()
+                    lHeartbeatThread.Join()
                 Catch exJoin As Exception
                 End Try
 
