@@ -40,7 +40,7 @@ Public Class AppSettingsMailbox
     ''' A missing or unreadable attribute is traced and leaves its property as it was.
     ''' </summary>
     Public Sub Load(ByVal pEle As XmlElement)
-        On Error GoTo L0
+        On Error GoTo ErrorHandler
         MailboxName = pEle.GetAttribute("MailboxName")
         MailboxActiveIdle = Boolean.Parse(pEle.GetAttribute("MailboxActiveIdle"))
         MailboxActiveIdleAdv = Boolean.Parse(pEle.GetAttribute("MailboxActiveIdleAdv"))
@@ -56,7 +56,7 @@ Public Class AppSettingsMailbox
         RefreshSocketReadPowersaving = Boolean.Parse(pEle.GetAttribute("RefreshSocketReadPowersaving"))
         RefreshSocketReadPowersavingAlter = Boolean.Parse(pEle.GetAttribute("RefreshSocketReadPowersavingAlter"))
         Exit Sub
-L0:
+ErrorHandler:
         Trace.WriteLine("AppSettingsMailbox.Load " & MailboxName & ": " & Err.Number & " " & Err.Description)
         Resume Next
     End Sub

@@ -408,7 +408,7 @@ Public Class AppSettingsScheduler
     Public Sub Load(ByVal pEle As XmlElement)
         ' Together with Resume Next below, a failure on one line moves on to the next
         ' statement instead of ending Load.
-        On Error GoTo L0
+        On Error GoTo ErrorHandler
 
         ' The name is read first so that error messages for later attributes show the service
         ' being loaded.
@@ -512,16 +512,16 @@ Public Class AppSettingsScheduler
 
         ' Keeps a load without errors out of the handler.
         Exit Sub
-L0:
+ErrorHandler:
         ' A Dim without an initializer is not reset when execution passes it again. Each later
-        ' error that returns here finds flag2 still True, so the message box appears at most
+        ' error that returns here finds lMessageShown still True, so the message box appears at most
         ' once per Load call while every failure is still traced. Each new call starts with
-        ' flag2 False.
-        Dim flag2 As Boolean
-        If Not flag2 Then
+        ' lMessageShown False.
+        Dim lMessageShown As Boolean
+        If Not lMessageShown Then
             ' MsgBox is modal, so Load waits here until the user closes the box.
             MsgBox(c.y(2057444024) + SchedulerServiceName + c.y(2057443967) + SetupName + c.y(2057443875), MsgBoxStyle.Information, SetupName & c.y(2057443883))
-            flag2 = True
+            lMessageShown = True
         End If
         ' One trace line for each failed attribute, with the service name, error number and
         ' description.

@@ -7,7 +7,7 @@ Public Class CapabilitiesCommand
     ''' <summary>
     ''' True only after an untagged line lists IDLE.
     ''' </summary>
-    Private m_AcceptableAuthProvided As Boolean = False 'does the server support IDLE?
+    Private m_IdleSupported As Boolean = False 'does the server support IDLE?
 
     Sub New(ByVal pClient As SchedLibClient)
         MyBase.New(pClient)
@@ -24,7 +24,7 @@ Public Class CapabilitiesCommand
         If pLine.Contains("CAPABILITY") = True And pLine.Contains("* CAPABILITY ") = True Then
             'the server must list IDLE among its capabilities
             If pLine.Contains("IDLE") Then
-                m_AcceptableAuthProvided = True 'found it!
+                m_IdleSupported = True 'found it!
             Else
                 Trace.WriteLine("server has status of " & pLine & " but does not provide a supported authentication method")
 
@@ -32,7 +32,7 @@ Public Class CapabilitiesCommand
                 MsgBox("server has status of " & pLine & " but does not provide a supported authentication method")
                 MsgBox("we support plain-text authentication... exiting...")
 
-                m_AcceptableAuthProvided = False
+                m_IdleSupported = False
             End If
         End If
 
@@ -44,15 +44,14 @@ Public Class CapabilitiesCommand
     Public Overrides Sub Send()
         '[2-1]
         'Client command lines are terminated by a CRLF.
-        Dim lcl_Cmd As String = "CAPABILITY"
-        SendCore(lcl_Cmd)
+        SendCore("CAPABILITY")
 
     End Sub
 
     Public Overrides Function ProcessOK(ByVal pLine As String, ByVal pMailboxFolder As String) As Boolean
         '[2-1]
         ' Only a server that listed IDLE goes on to SELECT, whatever the wording of its OK.
-        If m_AcceptableAuthProvided = True Then
+        If m_IdleSupported = True Then
             Dim lcl_SelectInboxCommand As New SelectInboxCommand(m_Client, pMailboxFolder)
             m_Client.CmdQueue.Enqueue(lcl_SelectInboxCommand)
         Else

@@ -5,9 +5,7 @@ Public Class ConnectionsEnumerator
     ''' </summary>
     Public Shared Function GetAvailableConnections() As List(Of String)
         Dim arlist As New List(Of String)
-        Dim retEnsureConnMgrReady As Boolean = False
-        retEnsureConnMgrReady = ConnectionsEnumerator.EnsureConnMgrReady
-        If retEnsureConnMgrReady = True Then
+        If EnsureConnMgrReady() Then
             Dim i As Integer = 0
             While True
                 ' A buffer of 1024 characters receives one connection name per call.

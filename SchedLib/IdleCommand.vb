@@ -37,8 +37,6 @@ Public Class IdleCommand
     ''' DONE must go out first so the server leaves idle state before the new command.
     ''' </summary>
     Sub RefreshSocketReset()
-        Dim lcl_IntPtrZero As IntPtr = IntPtr.Zero
-
         Trace.WriteLine("IdleCommand.RefreshSocketReset()")
 
         Dim lcl_DoneCommand As New DoneCommand(m_Client)
@@ -64,16 +62,16 @@ Public Class IdleCommand
             Trace.WriteLine("ProcessUntagged() received: " & m_Prefix & " " & pLine)
             If Regex.IsMatch(pLine, "^\* [0-9]+ EXISTS") Then
                 Dim lcl_Match As Match = Regex.Match(pLine, "^\* ([0-9]+) EXISTS")
-                Dim lcl_MAILBOXEMAILEXISTSFIRST As Long = lcl_Match.Result("$1")
+                Dim lcl_MailboxEmailEXISTSNEW As Long = lcl_Match.Result("$1")
 
                 ' A repeated count is ignored while m_EXISTS is not -1. Since m_EXISTS starts
                 ' at 0, only a veto reset re-enables processing of an unchanged count.
-                If lcl_MAILBOXEMAILEXISTSFIRST = pMailboxEmailEXISTS And m_EXISTS > (-1) Then
+                If lcl_MailboxEmailEXISTSNEW = pMailboxEmailEXISTS And m_EXISTS > (-1) Then
                     Trace.WriteLine("ProcessUntagged() last==new; cancel")
                     Return False
 
                 Else
-                    Trace.WriteLine("ProcessUntagged() last:" & pMailboxName & " Folder:" & lcl_MAILBOXEMAILEXISTSFIRST.ToString & " > Global:" & pMailboxEmailEXISTS.ToString & " Global:" & pMailboxEmailUIDNEXT.ToString & " UIDNEXT")
+                    Trace.WriteLine("ProcessUntagged() last:" & pMailboxName & " Folder:" & lcl_MailboxEmailEXISTSNEW.ToString & " > Global:" & pMailboxEmailEXISTS.ToString & " Global:" & pMailboxEmailUIDNEXT.ToString & " UIDNEXT")
 
                     ' Takes the count parsed by the base class for this command, if one was
                     ' seen.
@@ -87,7 +85,7 @@ Public Class IdleCommand
                         ' Any change in either direction counts here. The four chained checks
                         ' then follow, using the ScanImapIdle settings with the same
                         ' empty-value rule as in BaseCommand.
-                        If lcl_MAILBOXEMAILEXISTSFIRST <> pMailboxEmailEXISTS Then
+                        If lcl_MailboxEmailEXISTSNEW <> pMailboxEmailEXISTS Then
                             '(x>y || x<y) <=> x!=y
 
                             If (_Cont = True And pAppSettingsScheduler.ScanImapIdleFileExistActive = True And Len("A" + pAppSettingsScheduler.ScanImapIdleFileExist) > 1) Then
@@ -120,7 +118,7 @@ Public Class IdleCommand
 
                             If _Cont Then
 
-                                Trace.WriteLine("ProcessUntagged() m_EXISTS: " & CStr(lcl_MAILBOXEMAILEXISTSFIRST) & " <> " & CStr(pMailboxEmailEXISTS) & " new email !!!")
+                                Trace.WriteLine("ProcessUntagged() m_EXISTS: " & CStr(lcl_MailboxEmailEXISTSNEW) & " <> " & CStr(pMailboxEmailEXISTS) & " new email !!!")
 
                                 Trace.WriteLine("a plan has been found, raising ExecutePlan() event")
 
@@ -152,7 +150,7 @@ Public Class IdleCommand
                     Else
                         ' Only an increase counts here. A lower count skips the checks and
                         ' falls through to the updates below.
-                        If lcl_MAILBOXEMAILEXISTSFIRST > pMailboxEmailEXISTS Then
+                        If lcl_MailboxEmailEXISTSNEW > pMailboxEmailEXISTS Then
 
                             If (_Cont = True And pAppSettingsScheduler.ScanImapIdleFileExistActive = True And Len("A" + pAppSettingsScheduler.ScanImapIdleFileExist) > 1) Then
                                 _Cont = False
@@ -184,7 +182,7 @@ Public Class IdleCommand
 
                             If _Cont Then
 
-                                Trace.WriteLine("ProcessUntagged() m_EXISTS: " & CStr(lcl_MAILBOXEMAILEXISTSFIRST) & " > " & CStr(pMailboxEmailEXISTS) & " new email !!!")
+                                Trace.WriteLine("ProcessUntagged() m_EXISTS: " & CStr(lcl_MailboxEmailEXISTSNEW) & " > " & CStr(pMailboxEmailEXISTS) & " new email !!!")
 
                                 Trace.WriteLine("a plan has been found, raising ExecutePlan() event")
 
@@ -212,8 +210,8 @@ Public Class IdleCommand
                     ' from the server, e.g. 4392 becomes 4393. This includes a lower count in
                     ' increase-only mode.
                     pMailboxEmailUIDNEXT = pMailboxEmailUIDNEXT + 1
-                    m_EXISTS = lcl_MAILBOXEMAILEXISTSFIRST
-                    pMailboxEmailEXISTS = lcl_MAILBOXEMAILEXISTSFIRST
+                    m_EXISTS = lcl_MailboxEmailEXISTSNEW
+                    pMailboxEmailEXISTS = lcl_MailboxEmailEXISTSNEW
 
                 End If
 

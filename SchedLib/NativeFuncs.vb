@@ -42,23 +42,23 @@ Public Class NativeFuncs
     ''' <summary>
     ''' Shared by all calls: each PlaySound call overwrites both handles.
     ''' </summary>
-    Private Shared fc As IntPtr
-    Private Shared fb As IntPtr = IntPtr.Zero
+    Private Shared m_SoundHandle As IntPtr
+    Private Shared m_SoundWaitHandle As IntPtr = IntPtr.Zero
 
     Public Shared Function PlaySound(ByVal SoundLocation As String) As Integer
-        Dim ret1, ret2 As Integer
+        Dim ret1 As Integer
         ' A missing file returns -1, so it is not taken for a successful play, which returns 0.
         If Not IO.File.Exists(SoundLocation) Then Return -1
 
 
-        ret1 = NativeFuncs.SndOpen(SoundLocation, fc)
+        ret1 = NativeFuncs.SndOpen(SoundLocation, m_SoundHandle)
         ' ret1 joins the return codes of all four steps with Or, which cannot overflow on an
         ' error HRESULT, and only 0, when every step returned 0, is logged as success.
-        ret1 = ret1 Or SndGetWaitHandle(fc, fb)
-        ret1 = ret1 Or SndPlayAsync(fc, 0)
+        ret1 = ret1 Or SndGetWaitHandle(m_SoundHandle, m_SoundWaitHandle)
+        ret1 = ret1 Or SndPlayAsync(m_SoundHandle, 0)
         ' A timeout of -1 waits without limit, so PlaySound blocks until the sound finishes even
         ' though playback was started with SndPlayAsync.
-        ret1 = ret1 Or Win32.WaitForSingleObject(fb, -1)
+        ret1 = ret1 Or Win32.WaitForSingleObject(m_SoundWaitHandle, -1)
 
         If ret1 = 0 Then
             Trace.WriteLine("Wurde Sound erfolgreich abgespielt (""" & SoundLocation & """)")
@@ -66,7 +66,7 @@ Public Class NativeFuncs
             Trace.WriteLine("Fehler beim Abspielen von Sound (""" & SoundLocation & """): (" & ret1 & ")")
         End If
         ' The handle is closed only after the wait. Its result is not part of the returned value.
-        ret2 = NativeFuncs.SndClose(fc)
+        NativeFuncs.SndClose(m_SoundHandle)
         Return ret1
     End Function
 

@@ -44,7 +44,7 @@ ErrorHandler:
         On Error GoTo ErrorHandler
         Dim x As Integer
         Dim y As Integer
-        Dim totalkilled As Integer
+        Dim totalfound As Integer
         Dim proces As ProcessEntry()
         proces = ProcessEntry.GetProcesses : y = UBound(proces)
         While x < y + 1
@@ -53,7 +53,7 @@ ErrorHandler:
                     vbTab & "ProcessIid: " & proces(x).ProcessID.ToString & _
                     vbTab & "ThreadCount: " & proces(x).ThreadCount.ToString & _
                     vbTab & "BaseAddress: " & proces(x).BaseAddress.ToString)
-                totalkilled = totalkilled + 1
+                totalfound = totalfound + 1
             End If
             x = x + 1
         End While
@@ -61,7 +61,7 @@ ErrorHandler:
         If y < 0 Then
             Throw New Exception("Working Set is empty")
         End If
-        SearchTask = totalkilled
+        SearchTask = totalfound
         Exit Function
 ErrorHandler:
         Throw New Exception("Can't find Task : Error - " & Err.Number & " - " & Err.Description)
