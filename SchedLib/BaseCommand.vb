@@ -220,13 +220,13 @@ Public MustInherit Class BaseCommand
                 If pMailboxEmailEXISTSDiff Then
                     If lcl_MailboxEmailEXISTSNEW <> pMailboxEmailEXISTS Then
                         m_LooksLikeNewEmailArraived = True
-                        Trace.WriteLine("ProcessUntagged() m_EXISTS: " & CStr(lcl_MailboxEmailEXISTSNEW) & " <> " & CStr(pMailboxEmailEXISTS) & " new email !!!")
+                        Trace.WriteLine("ProcessUntagged() m_EXISTS: " & lcl_MailboxEmailEXISTSNEW & " <> " & pMailboxEmailEXISTS & " new email !!!")
                     End If
 
                 Else
                     If lcl_MailboxEmailEXISTSNEW > pMailboxEmailEXISTS Then
                         m_LooksLikeNewEmailArraived = True
-                        Trace.WriteLine("ProcessUntagged() m_EXISTS: " & CStr(lcl_MailboxEmailEXISTSNEW) & " > " & CStr(pMailboxEmailEXISTS) & " new email !!!")
+                        Trace.WriteLine("ProcessUntagged() m_EXISTS: " & lcl_MailboxEmailEXISTSNEW & " > " & pMailboxEmailEXISTS & " new email !!!")
                     End If
                 End If
 
@@ -248,7 +248,7 @@ Public MustInherit Class BaseCommand
                     ' The Or keeps a verdict already reached from EXISTS. Diff mode is
                     ' cleared, so later comparisons count only increases.
                     If lcl_MailboxEmailUIDNEXTNEW <> pMailboxEmailUIDNEXT Or m_LooksLikeNewEmailArraived Then
-                        Trace.WriteLine("ProcessUntagged() m_UIDNEXT: " & CStr(lcl_MailboxEmailUIDNEXTNEW) & " <> " & CStr(pMailboxEmailUIDNEXT) & " new email !!!")
+                        Trace.WriteLine("ProcessUntagged() m_UIDNEXT: " & lcl_MailboxEmailUIDNEXTNEW & " <> " & pMailboxEmailUIDNEXT & " new email !!!")
                         m_LooksLikeNewEmailArraived = True
                         pMailboxEmailEXISTSDiff = False
                     Else
@@ -257,10 +257,10 @@ Public MustInherit Class BaseCommand
 
                 Else
                     If lcl_MailboxEmailUIDNEXTNEW > pMailboxEmailUIDNEXT Or m_LooksLikeNewEmailArraived Then
-                        Trace.WriteLine("ProcessUntagged() m_UIDNEXT: " & CStr(lcl_MailboxEmailUIDNEXTNEW) & " > " & CStr(pMailboxEmailUIDNEXT) & " new email !!!")
+                        Trace.WriteLine("ProcessUntagged() m_UIDNEXT: " & lcl_MailboxEmailUIDNEXTNEW & " > " & pMailboxEmailUIDNEXT & " new email !!!")
                         m_LooksLikeNewEmailArraived = True
                     Else
-                        Trace.WriteLine("ProcessUntagged() m_UIDNEXT: " & CStr(lcl_MailboxEmailUIDNEXTNEW) & " <= " & CStr(pMailboxEmailUIDNEXT) & " no new email !!!")
+                        Trace.WriteLine("ProcessUntagged() m_UIDNEXT: " & lcl_MailboxEmailUIDNEXTNEW & " <= " & pMailboxEmailUIDNEXT & " no new email !!!")
                         m_LooksLikeNewEmailArraived = False
                     End If
 

@@ -118,7 +118,7 @@ Public Class IdleCommand
 
                             If _Cont Then
 
-                                Trace.WriteLine("ProcessUntagged() m_EXISTS: " & CStr(lcl_MailboxEmailEXISTSNEW) & " <> " & CStr(pMailboxEmailEXISTS) & " new email !!!")
+                                Trace.WriteLine("ProcessUntagged() m_EXISTS: " & lcl_MailboxEmailEXISTSNEW & " <> " & pMailboxEmailEXISTS & " new email !!!")
 
                                 Trace.WriteLine("a plan has been found, raising ExecutePlan() event")
 
@@ -182,7 +182,7 @@ Public Class IdleCommand
 
                             If _Cont Then
 
-                                Trace.WriteLine("ProcessUntagged() m_EXISTS: " & CStr(lcl_MailboxEmailEXISTSNEW) & " > " & CStr(pMailboxEmailEXISTS) & " new email !!!")
+                                Trace.WriteLine("ProcessUntagged() m_EXISTS: " & lcl_MailboxEmailEXISTSNEW & " > " & pMailboxEmailEXISTS & " new email !!!")
 
                                 Trace.WriteLine("a plan has been found, raising ExecutePlan() event")
 

@@ -401,7 +401,7 @@ Public Class SchedLibClient
 
         ' Needs a non-empty username and password, as String.Replace throws on an empty or Nothing
         ' search value.
-        Trace.WriteLine("SchedLibClient:Send: " + pBuffer.ToString().Replace(m_Username, m_MailboxName).Replace(LoginCommand.Quoted(m_Password), """******""").Replace(m_Password, "******"))
+        Trace.WriteLine("SchedLibClient:Send: " + pBuffer.Replace(m_Username, m_MailboxName).Replace(LoginCommand.Quoted(m_Password), """******""").Replace(m_Password, "******"))
 
         If Win32.TraceSoundImapTrafficActive = True Then
             Dim WaveApp As String = NativeFuncs.GetApplicationDirectory()
@@ -966,7 +966,7 @@ Public Class SchedLibClient
                 Trace.WriteLine("SchedLibClient:Disconnect: PLAINsocketclose failed: " + lError.ToString())
             End If
         Catch ex As Exception
-            Trace.WriteLine("SchedLibClient:Disconnect: Exception: " + ex.Message.ToString())
+            Trace.WriteLine("SchedLibClient:Disconnect: Exception: " + ex.Message)
         End Try
     End Sub
 
@@ -1097,7 +1097,7 @@ Public Class SchedLibClient
                         ' A separator is appended before splitting, so a valid "hh:mm:ss" yields 4
                         ' parts (UBound 3). Any other format shows a message box and fails the
                         ' whole plan with False.
-                        TimePlanReadBuffer = Split(CStr(TempMinElements(0)) + ITEMSTIMESEP, ITEMSTIMESEP)
+                        TimePlanReadBuffer = Split(TempMinElements(0) + ITEMSTIMESEP, ITEMSTIMESEP)
                         TimePlanAdd = UBound(TimePlanReadBuffer)
                         If TimePlanAdd = 3 Then
                             TimePlanSecs = CInt(TimePlanReadBuffer(0)) * 60 * 60 + CInt(TimePlanReadBuffer(1)) * 60 + CInt(TimePlanReadBuffer(2))
@@ -1108,7 +1108,7 @@ Public Class SchedLibClient
                         End If
 
                         TimePeriodEndDate = #1/1/2010#
-                        TimePlanReadBufferEnd = Split(CStr(TempMinElements(1)) + ITEMSTIMESEP, ITEMSTIMESEP)
+                        TimePlanReadBufferEnd = Split(TempMinElements(1) + ITEMSTIMESEP, ITEMSTIMESEP)
                         TimePlanAdd = UBound(TimePlanReadBufferEnd)
                         If TimePlanAdd = 3 Then
                             TimePlanSecsEnd = CInt(TimePlanReadBufferEnd(0)) * 60 * 60 + CInt(TimePlanReadBufferEnd(1)) * 60 + CInt(TimePlanReadBufferEnd(2))
@@ -1121,37 +1121,37 @@ Public Class SchedLibClient
                         ' Fields 2 to 8 set the day values 1 to 7 in that order. Each value is
                         ' compared with Weekday(..., Monday), so field 2 pairs with Monday and
                         ' field 8 with Sunday.
-                        If CStr(TempMinElements(2)) = VALUETRUE Then
+                        If TempMinElements(2) = VALUETRUE Then
                             TimeStartMon = 1
                         Else
                             TimeStartMon = 0
                         End If
-                        If CStr(TempMinElements(3)) = VALUETRUE Then
+                        If TempMinElements(3) = VALUETRUE Then
                             TimeStartTue = 2
                         Else
                             TimeStartTue = 0
                         End If
-                        If CStr(TempMinElements(4)) = VALUETRUE Then
+                        If TempMinElements(4) = VALUETRUE Then
                             TimeStartWed = 3
                         Else
                             TimeStartWed = 0
                         End If
-                        If CStr(TempMinElements(5)) = VALUETRUE Then
+                        If TempMinElements(5) = VALUETRUE Then
                             TimeStartThu = 4
                         Else
                             TimeStartThu = 0
                         End If
-                        If CStr(TempMinElements(6)) = VALUETRUE Then
+                        If TempMinElements(6) = VALUETRUE Then
                             TimeStartFri = 5
                         Else
                             TimeStartFri = 0
                         End If
-                        If CStr(TempMinElements(7)) = VALUETRUE Then
+                        If TempMinElements(7) = VALUETRUE Then
                             TimeStartSat = 6
                         Else
                             TimeStartSat = 0
                         End If
-                        If CStr(TempMinElements(8)) = VALUETRUE Then
+                        If TempMinElements(8) = VALUETRUE Then
                             TimeStartSun = 7
                         Else
                             TimeStartSun = 0

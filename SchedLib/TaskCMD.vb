@@ -49,7 +49,7 @@ ErrorHandler:
         proces = ProcessEntry.GetProcesses : y = UBound(proces)
         While x < y + 1
             If proces(x).ExeFile = searchtaskname Then
-                System.Diagnostics.Trace.WriteLine(vbTab & "Processname: " & proces(x).ExeFile.ToString & _
+                System.Diagnostics.Trace.WriteLine(vbTab & "Processname: " & proces(x).ExeFile & _
                     vbTab & "ProcessIid: " & proces(x).ProcessID.ToString & _
                     vbTab & "ThreadCount: " & proces(x).ThreadCount.ToString & _
                     vbTab & "BaseAddress: " & proces(x).BaseAddress.ToString)

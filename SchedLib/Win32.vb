@@ -997,7 +997,7 @@ Public Module Win32
             ' New version information succeeded.
             ACStatus = stat2.ACLineStatus
             ' BattCurrent is set only on the EX2 path.
-            BattCurrent = Convert.ToInt32(stat2.BatteryCurrent)
+            BattCurrent = stat2.BatteryCurrent
             Exit Sub
         End If
         ' Get the old version information.
@@ -1005,7 +1005,7 @@ Public Module Win32
         If (SchedLib.GetSystemPowerStatusEx(stat, False) <> 1) Then
 
         Else
-            ACStatus = Convert.ToInt16(stat.ACLineStatus)
+            ACStatus = stat.ACLineStatus
         End If
     End Sub
     Public Sub GetCurrentPowerState(ByRef PowerStateMsg As String, ByRef PowerStateInt As Integer, ByRef PowerStateKw As SystemPowerStates)
