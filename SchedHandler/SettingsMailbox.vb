@@ -1,7 +1,7 @@
 Public Class SettingsMailbox
     Public Pressed_Cancel_Mailbox As Boolean
 
-    Private Sub SettingsMailbox_Just_To_Issue_Warning(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ChkSaveSettings.CheckStateChanged
+    Private Sub ChkSaveSettings_CheckStateChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ChkSaveSettings.CheckStateChanged
 
         ' No warning while the form is hidden, so Checked can be set before showing.
         If Me.Visible = False Then Exit Sub
@@ -12,14 +12,14 @@ Public Class SettingsMailbox
 
     End Sub
 
-    Private Sub Settings_Imap_Idle_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub SettingsMailbox_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' Starts False, so any close other than Cancel counts as Apply.
         Me.Pressed_Cancel_Mailbox = False
         Me.Refresh()
         Me.TbBoxName.Focus()
     End Sub
 
-    Private Sub nudPort_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles NudPort.ValueChanged
+    Private Sub NudPort_ValueChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles NudPort.ValueChanged
         Dim lAppSettingsMailbox As New SchedLib.AppSettingsMailbox
         ' Passing the value through the Port setter makes the box show the port as that setter
         ' stores it.
@@ -27,26 +27,26 @@ Public Class SettingsMailbox
         Me.NudPort.Value = lAppSettingsMailbox.Port
     End Sub
 
-    Private Sub chkSSL_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles ChkSsl.CheckStateChanged
+    Private Sub ChkSsl_CheckStateChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles ChkSsl.CheckStateChanged
         Dim lAppSettingsMailbox As New SchedLib.AppSettingsMailbox
         ' The SSL flag makes the same round trip through PortSSL.
         lAppSettingsMailbox.PortSSL = Me.ChkSsl.Checked
         Me.ChkSsl.Checked = lAppSettingsMailbox.PortSSL
     End Sub
 
-    Private Sub miEmailCRMOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MiMailboxOk.Click
+    Private Sub MiMailboxOk_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MiMailboxOk.Click
         Pressed_Cancel_Mailbox = False
         Me.Close()
         Me.Refresh()
     End Sub
 
-    Private Sub miEmailCRMCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MiMailboxCancel.Click
+    Private Sub MiMailboxCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MiMailboxCancel.Click
         Pressed_Cancel_Mailbox = True
         Me.Close()
         Me.Refresh()
     End Sub
 
-    Private Sub chkBoxActiveIdle_CheckStateChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles ChkBoxActiveIdleAdv.CheckStateChanged
+    Private Sub ChkBoxActiveIdleAdv_CheckStateChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles ChkBoxActiveIdleAdv.CheckStateChanged
         If Me.ChkBoxActiveIdleAdv.Checked = True Then
             ' Height 0 hides the advanced panel. 86 is in 96-dpi layout units, so a ScaleFactor of
             ' 2 gives 172 pixels.
