@@ -9,11 +9,8 @@ Partial Public Class SchedHandler
     Inherits System.Windows.Forms.Form
 
     Public Function GetAvailableDestinations() As List(Of String)
-        Dim m_Destinations As List(Of String)
-
         ' The order of this list fixes the combo indices from 1 upward.
-        m_Destinations = ConnectionsEnumerator.GetAvailableConnections
-        Return m_Destinations
+        Return ConnectionsEnumerator.GetAvailableConnections
 
     End Function
 
@@ -67,137 +64,132 @@ Partial Public Class SchedHandler
         ' the failing one. One bad field therefore does not stop the rest of the load or the save.
         On Error GoTo Errorex
 
-        Dim A01_Settings As New AppSettingsCollection
-        Dim Ai As AppSettingsScheduler
+        Dim lSettings As New AppSettingsCollection
+        Dim lStored As AppSettingsScheduler
 
         ' These trace settings come from the main window. They are written into the collection so
         ' the Save below stores them together with the profile.
-        _pendingMessage = Me._logToFileNameTextBox.Text
-        A01_Settings.TraceFileLocationBasic = _pendingMessage
+        lSettings.TraceFileLocationBasic = Me._logToFileNameTextBox.Text
 
-        A01_Settings.TraceLevel = Me._tracingLevelNumeric.Value
-        A01_Settings.TraceSoundActive = Me._tracingBasicSoundCheckBox.Checked
-        A01_Settings.TraceSoundNetActive = Me._tracingBasicSoundNetCheckBox.Checked
-        A01_Settings.TraceSoundImapTrafficActive = Me._tracingImapTrafficCheckBox.Checked
+        lSettings.TraceLevel = Me._tracingLevelNumeric.Value
+        lSettings.TraceSoundActive = Me._tracingBasicSoundCheckBox.Checked
+        lSettings.TraceSoundNetActive = Me._tracingBasicSoundNetCheckBox.Checked
+        lSettings.TraceSoundImapTrafficActive = Me._tracingImapTrafficCheckBox.Checked
 
         Dim ctl As New SettingsScheduler
-        Dim Bi As AppSettingsScheduler = New AppSettingsScheduler
+        Dim lProfile As AppSettingsScheduler = New AppSettingsScheduler
 
         ' "Alle" must be added first so it sits at index 0. The stored connection numbers depend
         ' on that offset.
         ctl._networkConnectionComboBox.Items.Add("Alle")
 
-        Dim m_Destinations As List(Of String)
-        Dim destination As String
-
-        m_Destinations = GetAvailableDestinations()
-        For Each destination In m_Destinations
+        For Each destination As String In GetAvailableDestinations()
             ctl._networkConnectionComboBox.Items.Add(destination)
         Next
 
         If (pSchedulerName IsNot Nothing) Then
-            If (A01_Settings.SettingsScheduler.ContainsKey(pSchedulerName)) Then
-                Ai = A01_Settings.SettingsScheduler.Item(pSchedulerName)
+            If (lSettings.SettingsScheduler.ContainsKey(pSchedulerName)) Then
+                lStored = lSettings.SettingsScheduler.Item(pSchedulerName)
 
-                ctl._schedulerServiceActiveCheckBox.Checked = Ai.SchedulerServiceActive
-                ctl._schedulerServiceNameTextBox.Text = Ai.SchedulerServiceName
+                ctl._schedulerServiceActiveCheckBox.Checked = lStored.SchedulerServiceActive
+                ctl._schedulerServiceNameTextBox.Text = lStored.SchedulerServiceName
 
-                ctl._timePlanActiveCheckBox.Checked = Ai.TimePlanActive
-                For Each SplitString In Split(Ai.TimePlanList, vbNewLine)
+                ctl._timePlanActiveCheckBox.Checked = lStored.TimePlanActive
+                For Each SplitString In Split(lStored.TimePlanList, vbNewLine)
                     If (Len(" " & SplitString) > 1) Then
                         ctl._timePlanCheckListBox.Items.Add(SplitString)
                     End If
                 Next
 
-                ctl._networkConnectionActiveCheckBox.Checked = Ai.ExecuteNetworkConnectionActive
-                ctl._networkConnectionActiveAdvCheckBox.Checked = Ai.ExecuteNetworkConnectionADV
-                ctl._networkConnectionServerTextBox.Text = Ai.ExecuteNetworkConnectionServer
-                ctl._networkConnectionServerPortUpDown.Value = Ai.ExecuteNetworkConnectionServerPort
-                ctl._networkConnectionServerPortSslCheckBox.Checked = Ai.ExecuteNetworkConnectionServerPortSSL
-                If Ai.ExecuteNetworkConnectionUseSpecific = True Then
+                ctl._networkConnectionActiveCheckBox.Checked = lStored.ExecuteNetworkConnectionActive
+                ctl._networkConnectionActiveAdvCheckBox.Checked = lStored.ExecuteNetworkConnectionADV
+                ctl._networkConnectionServerTextBox.Text = lStored.ExecuteNetworkConnectionServer
+                ctl._networkConnectionServerPortUpDown.Value = lStored.ExecuteNetworkConnectionServerPort
+                ctl._networkConnectionServerPortSslCheckBox.Checked = lStored.ExecuteNetworkConnectionServerPortSSL
+                If lStored.ExecuteNetworkConnectionUseSpecific = True Then
                     ' The stored number is used directly as a combo index. It only lines up if the
                     ' available connections are listed in the same order as when it was saved.
-                    ctl._networkConnectionComboBox.SelectedIndex = Ai.ExecuteNetworkConnection
+                    ctl._networkConnectionComboBox.SelectedIndex = lStored.ExecuteNetworkConnection
                 Else
                     ctl._networkConnectionComboBox.SelectedIndex = 0
                 End If
-                ctl._networkConnectionSpecStrictCheckBox.Checked = Ai.ExecuteNetworkConnectionStrict
-                ctl._networkConnectionSpecAlternativeCheckBox.Checked = Ai.ExecuteNetworkConnectionAlternative
-                ctl._networkConnectionRoamingCheckBox.Checked = Ai.ExecuteNetworkConnectionRoaming
-                ctl._networkConnectionRefreshUpDown.Value = Ai.ExecuteNetworkConnectionRefresh
-                ctl._networkConnectionResetCheckBox.Checked = Ai.ExecuteNetworkConnectionReset
-                ctl._networkConnectionRestartCheckBox.Checked = Ai.ExecuteNetworkConnectionRestart
-                ctl._networkConnectionDoNotResetCheckBox.Checked = Ai.ExecuteNetworkConnectionDoNotReset
+                ctl._networkConnectionSpecStrictCheckBox.Checked = lStored.ExecuteNetworkConnectionStrict
+                ctl._networkConnectionSpecAlternativeCheckBox.Checked = lStored.ExecuteNetworkConnectionAlternative
+                ctl._networkConnectionRoamingCheckBox.Checked = lStored.ExecuteNetworkConnectionRoaming
+                ctl._networkConnectionRefreshUpDown.Value = lStored.ExecuteNetworkConnectionRefresh
+                ctl._networkConnectionResetCheckBox.Checked = lStored.ExecuteNetworkConnectionReset
+                ctl._networkConnectionRestartCheckBox.Checked = lStored.ExecuteNetworkConnectionRestart
+                ctl._networkConnectionDoNotResetCheckBox.Checked = lStored.ExecuteNetworkConnectionDoNotReset
 
-                ctl._scanImapIdleActiveCheckBox.Checked = Ai.ScanImapIdleActive
-                For Each SplitString In Split(Ai.ScanImapIdleList, vbNewLine)
+                ctl._scanImapIdleActiveCheckBox.Checked = lStored.ScanImapIdleActive
+                For Each SplitString In Split(lStored.ScanImapIdleList, vbNewLine)
                     If (Len(" " & SplitString) > 1) Then
                         ctl._scanImapIdleListBox.Items.Add(SplitString)
                     End If
                 Next
-                ctl._imapIdleEmailExistsResetCheckBox.Checked = Ai.ScanImapIdleEmailEXISTSReset
-                ctl._imapIdleFileExistActiveCheckBox.Checked = Ai.ScanImapIdleFileExistActive
-                ctl._imapIdleFileExistTextBox.Text = Ai.ScanImapIdleFileExist
-                ctl._imapIdleFileNotExistActiveCheckBox.Checked = Ai.ScanImapIdleFileNotExistActive
-                ctl._imapIdleFileNotExistTextBox.Text = Ai.ScanImapIdleFileNotExist
-                ctl._imapIdleApplRunningActiveCheckBox.Checked = Ai.ScanImapIdleApplRunningActive
-                ctl._imapIdleApplRunningTextBox.Text = Ai.ScanImapIdleApplRunning
-                ctl._imapIdleApplNotRunningActiveCheckBox.Checked = Ai.ScanImapIdleApplNotRunningActive
-                ctl._imapIdleApplNotRunningTextBox.Text = Ai.ScanImapIdleApplNotRunning
+                ctl._imapIdleEmailExistsResetCheckBox.Checked = lStored.ScanImapIdleEmailEXISTSReset
+                ctl._imapIdleFileExistActiveCheckBox.Checked = lStored.ScanImapIdleFileExistActive
+                ctl._imapIdleFileExistTextBox.Text = lStored.ScanImapIdleFileExist
+                ctl._imapIdleFileNotExistActiveCheckBox.Checked = lStored.ScanImapIdleFileNotExistActive
+                ctl._imapIdleFileNotExistTextBox.Text = lStored.ScanImapIdleFileNotExist
+                ctl._imapIdleApplRunningActiveCheckBox.Checked = lStored.ScanImapIdleApplRunningActive
+                ctl._imapIdleApplRunningTextBox.Text = lStored.ScanImapIdleApplRunning
+                ctl._imapIdleApplNotRunningActiveCheckBox.Checked = lStored.ScanImapIdleApplNotRunningActive
+                ctl._imapIdleApplNotRunningTextBox.Text = lStored.ScanImapIdleApplNotRunning
 
-                ctl._scanWheelTimeActiveCheckBox.Checked = Ai.ScanWheelTimeActive
-                ctl._scanWheelTimeUpDown.Value = Ai.ScanWheelTime
-                ctl._scanFileExistActiveCheckBox.Checked = Ai.ScanFileExistActive
-                ctl._scanFileExistTextBox.Text = Ai.ScanFileExist
-                ctl._scanFileNotExistActiveCheckBox.Checked = Ai.ScanFileNotExistActive
-                ctl._scanFileNotExistTextBox.Text = Ai.ScanFileNotExist
-                ctl._scanApplRunningActiveCheckBox.Checked = Ai.ScanApplRunningActive
-                ctl._scanApplRunningTextBox.Text = Ai.ScanApplRunning
-                ctl._scanApplNotRunningActiveCheckBox.Checked = Ai.ScanApplNotRunningActive
-                ctl._scanApplNotRunningTextBox.Text = Ai.ScanApplNotRunning
+                ctl._scanWheelTimeActiveCheckBox.Checked = lStored.ScanWheelTimeActive
+                ctl._scanWheelTimeUpDown.Value = lStored.ScanWheelTime
+                ctl._scanFileExistActiveCheckBox.Checked = lStored.ScanFileExistActive
+                ctl._scanFileExistTextBox.Text = lStored.ScanFileExist
+                ctl._scanFileNotExistActiveCheckBox.Checked = lStored.ScanFileNotExistActive
+                ctl._scanFileNotExistTextBox.Text = lStored.ScanFileNotExist
+                ctl._scanApplRunningActiveCheckBox.Checked = lStored.ScanApplRunningActive
+                ctl._scanApplRunningTextBox.Text = lStored.ScanApplRunning
+                ctl._scanApplNotRunningActiveCheckBox.Checked = lStored.ScanApplNotRunningActive
+                ctl._scanApplNotRunningTextBox.Text = lStored.ScanApplNotRunning
 
-                ctl._pollMailboxActiveCheckBox.Checked = Ai.ExecutePollMailboxActive
-                ctl._pollMailboxWaitForAnswerCheckBox.Checked = Ai.ExecutePollMailboxWaitForAnswer
+                ctl._pollMailboxActiveCheckBox.Checked = lStored.ExecutePollMailboxActive
+                ctl._pollMailboxWaitForAnswerCheckBox.Checked = lStored.ExecutePollMailboxWaitForAnswer
 
-                For Each SplitString In Split(Ai.ExecutePollMailboxList, vbNewLine)
+                For Each SplitString In Split(lStored.ExecutePollMailboxList, vbNewLine)
                     If (Len(" " & SplitString) > 1) Then
                         ctl._executePollMailboxesListBox.Items.Add(SplitString)
                     End If
                 Next
 
-                ctl._cmdActiveCheckBox.Checked = Ai.ExecuteCmdActive
-                ctl._cmdTextBox.Text = Ai.ExecuteCmd
-                ctl._cmdParameterTextBox.Text = Ai.ExecuteCmdParameter
-                ctl._createActiveCheckBox.Checked = Ai.ExecuteCreateActive
-                ctl._createTextBox.Text = Ai.ExecuteCreate
-                ctl._deleteActiveCheckBox.Checked = Ai.ExecuteDeleteActive
-                ctl._deleteTextBox.Text = Ai.ExecuteDelete
-                ctl._killActiveCheckBox.Checked = Ai.ExecuteKillActive
-                ctl._killTextBox.Text = Ai.ExecuteKill
-                ctl._playSoundActiveCheckBox.Checked = Ai.ExecutePlaySoundActive
-                ctl._playSoundTextBox.Text = Ai.ExecutePlaySound
-                ctl._switchActiveCheckBox.Checked = Ai.ExecuteSwitchActive
-                ctl._switchRadioActiveCheckBox.Checked = Ai.ExecuteSwitchRadioActive
-                ctl._switchRadioOnRadioButton.Checked = Ai.ExecuteSwitchRadioOn
-                ctl._switchRadioOffRadioButton.Checked = Ai.ExecuteSwitchRadioOff
-                ctl._switchRadioToggleRadioButton.Checked = Ai.ExecuteSwitchRadioToggle
-                ctl._switchGprsActiveCheckBox.Checked = Ai.ExecuteSwitchGPRSActive
-                ctl._switchGprsOnRadioButton.Checked = Ai.ExecuteSwitchGPRSOn
-                ctl._switchGprsOffRadioButton.Checked = Ai.ExecuteSwitchGPRSOff
-                ctl._switchGprsToggleRadioButton.Checked = Ai.ExecuteSwitchGPRSToggle
-                ctl._switchWlanActiveCheckBox.Checked = Ai.ExecuteSwitchWlanActive
-                ctl._switchWlanOnRadioButton.Checked = Ai.ExecuteSwitchWlanOn
-                ctl._switchWlanOffRadioButton.Checked = Ai.ExecuteSwitchWlanOff
-                ctl._switchWlanToggleRadioButton.Checked = Ai.ExecuteSwitchWlanToggle
-                ctl._switchBluetoothActiveCheckBox.Checked = Ai.ExecuteSwitchBluetoothActive
-                ctl._switchBluetoothOnRadioButton.Checked = Ai.ExecuteSwitchBluetoothOn
-                ctl._switchBluetoothOffRadioButton.Checked = Ai.ExecuteSwitchBluetoothOff
-                ctl._switchBluetoothToggleRadioButton.Checked = Ai.ExecuteSwitchBluetoothToggle
+                ctl._cmdActiveCheckBox.Checked = lStored.ExecuteCmdActive
+                ctl._cmdTextBox.Text = lStored.ExecuteCmd
+                ctl._cmdParameterTextBox.Text = lStored.ExecuteCmdParameter
+                ctl._createActiveCheckBox.Checked = lStored.ExecuteCreateActive
+                ctl._createTextBox.Text = lStored.ExecuteCreate
+                ctl._deleteActiveCheckBox.Checked = lStored.ExecuteDeleteActive
+                ctl._deleteTextBox.Text = lStored.ExecuteDelete
+                ctl._killActiveCheckBox.Checked = lStored.ExecuteKillActive
+                ctl._killTextBox.Text = lStored.ExecuteKill
+                ctl._playSoundActiveCheckBox.Checked = lStored.ExecutePlaySoundActive
+                ctl._playSoundTextBox.Text = lStored.ExecutePlaySound
+                ctl._switchActiveCheckBox.Checked = lStored.ExecuteSwitchActive
+                ctl._switchRadioActiveCheckBox.Checked = lStored.ExecuteSwitchRadioActive
+                ctl._switchRadioOnRadioButton.Checked = lStored.ExecuteSwitchRadioOn
+                ctl._switchRadioOffRadioButton.Checked = lStored.ExecuteSwitchRadioOff
+                ctl._switchRadioToggleRadioButton.Checked = lStored.ExecuteSwitchRadioToggle
+                ctl._switchGprsActiveCheckBox.Checked = lStored.ExecuteSwitchGPRSActive
+                ctl._switchGprsOnRadioButton.Checked = lStored.ExecuteSwitchGPRSOn
+                ctl._switchGprsOffRadioButton.Checked = lStored.ExecuteSwitchGPRSOff
+                ctl._switchGprsToggleRadioButton.Checked = lStored.ExecuteSwitchGPRSToggle
+                ctl._switchWlanActiveCheckBox.Checked = lStored.ExecuteSwitchWlanActive
+                ctl._switchWlanOnRadioButton.Checked = lStored.ExecuteSwitchWlanOn
+                ctl._switchWlanOffRadioButton.Checked = lStored.ExecuteSwitchWlanOff
+                ctl._switchWlanToggleRadioButton.Checked = lStored.ExecuteSwitchWlanToggle
+                ctl._switchBluetoothActiveCheckBox.Checked = lStored.ExecuteSwitchBluetoothActive
+                ctl._switchBluetoothOnRadioButton.Checked = lStored.ExecuteSwitchBluetoothOn
+                ctl._switchBluetoothOffRadioButton.Checked = lStored.ExecuteSwitchBluetoothOff
+                ctl._switchBluetoothToggleRadioButton.Checked = lStored.ExecuteSwitchBluetoothToggle
 
-                ctl._switchBluetoothActiveAltCheckBox.Checked = Ai.ExecuteSwitchBluetoothActiveAlt
-                ctl._switchBluetoothOnAltRadioButton.Checked = Ai.ExecuteSwitchBluetoothOnAlt
-                ctl._switchBluetoothOffAltRadioButton.Checked = Ai.ExecuteSwitchBluetoothOffAlt
-                ctl._switchBluetoothToggleAltRadioButton.Checked = Ai.ExecuteSwitchBluetoothToggleAlt
+                ctl._switchBluetoothActiveAltCheckBox.Checked = lStored.ExecuteSwitchBluetoothActiveAlt
+                ctl._switchBluetoothOnAltRadioButton.Checked = lStored.ExecuteSwitchBluetoothOnAlt
+                ctl._switchBluetoothOffAltRadioButton.Checked = lStored.ExecuteSwitchBluetoothOffAlt
+                ctl._switchBluetoothToggleAltRadioButton.Checked = lStored.ExecuteSwitchBluetoothToggleAlt
 
                 ' Any active radio, GPRS, WLAN or Bluetooth toggle forces the master switch on,
                 ' whatever ExecuteSwitchActive held.
@@ -209,35 +201,35 @@ Partial Public Class SchedHandler
                     ctl._switchActiveCheckBox.Checked = True
                 End If
 
-                ctl._regKeyGprsActiveCheckBox.Checked = Ai.ExecuteRegKeyGPRSActive
-                ctl._regKeyGprsAlwaysOnCheckBox.Checked = Ai.ExecuteRegKeyGPRSAlwaysOn
-                ctl._regKeyGprsIdleTimeUpDown.Value = Ai.ExecuteRegKeyGPRSIdleTime
-                ctl._powerWakeupActiveCheckBox.Checked = Ai.ExecutePowerWakeupActive
-                ctl._powerSleepActiveCheckBox.Checked = Ai.ExecutePowerSleepActive
-                ctl._powerSleepTimeUpDown.Value = Ai.ExecutePowerSleepTime
-                ctl._powerSleepAlterCheckBox.Checked = Ai.ExecutePowerSleepAlter
+                ctl._regKeyGprsActiveCheckBox.Checked = lStored.ExecuteRegKeyGPRSActive
+                ctl._regKeyGprsAlwaysOnCheckBox.Checked = lStored.ExecuteRegKeyGPRSAlwaysOn
+                ctl._regKeyGprsIdleTimeUpDown.Value = lStored.ExecuteRegKeyGPRSIdleTime
+                ctl._powerWakeupActiveCheckBox.Checked = lStored.ExecutePowerWakeupActive
+                ctl._powerSleepActiveCheckBox.Checked = lStored.ExecutePowerSleepActive
+                ctl._powerSleepTimeUpDown.Value = lStored.ExecutePowerSleepTime
+                ctl._powerSleepAlterCheckBox.Checked = lStored.ExecutePowerSleepAlter
 
             End If
 
         End If
 
-        For Each [aS] In A01_Settings.SettingsMailbox.Values
+        For Each lMailbox In lSettings.SettingsMailbox.Values
             ' Only mailboxes with idle monitoring enabled are offered in this list.
-            If [aS].MailboxActiveIdle Then
-                ctl._mailboxesListBox.Items.Add([aS].MailboxName)
+            If lMailbox.MailboxActiveIdle Then
+                ctl._mailboxesListBox.Items.Add(lMailbox.MailboxName)
             End If
         Next
 
         Dim xpAccountName As String = String.Empty
         Dim xpEmailAccount As EmailAccount
         Dim xpOutlook As New Microsoft.WindowsMobile.PocketOutlook.OutlookSession
-        Dim ED As IEnumerator
+        Dim lAccountEnumerator As IEnumerator
 
         ' Lists the device's Pocket Outlook e-mail accounts for the poll-mailbox selection.
-        ED = xpOutlook.EmailAccounts.GetEnumerator
+        lAccountEnumerator = xpOutlook.EmailAccounts.GetEnumerator
 
-        While ED.MoveNext
-            xpEmailAccount = CType(ED.Current, EmailAccount)
+        While lAccountEnumerator.MoveNext
+            xpEmailAccount = CType(lAccountEnumerator.Current, EmailAccount)
             If (Len("   " & xpEmailAccount.Name) > 1) Then
                 xpAccountName = xpEmailAccount.Name
                 ctl._pollMailboxesListBox.Items.Add(xpAccountName)
@@ -257,9 +249,9 @@ Partial Public Class SchedHandler
         Dim ComboBoxExecuteNetworkConnectionIndex As Integer
 
         If Not ctl.Pressed_Cancel_Scheduler Then
-            Bi.SchedulerServiceActive = ctl._schedulerServiceActiveCheckBox.Checked
-            Bi.SchedulerServiceName = ctl._schedulerServiceNameTextBox.Text
-            Bi.TimePlanActive = ctl._timePlanActiveCheckBox.Checked
+            lProfile.SchedulerServiceActive = ctl._schedulerServiceActiveCheckBox.Checked
+            lProfile.SchedulerServiceName = ctl._schedulerServiceNameTextBox.Text
+            lProfile.TimePlanActive = ctl._timePlanActiveCheckBox.Checked
 
             ' The time plan list is written only when the time plan is enabled. Otherwise the new
             ' profile keeps its default list and the old entries are dropped.
@@ -272,18 +264,18 @@ Partial Public Class SchedHandler
                     For iTimeCount1 = 0 To iTimeCount - 1 Step 1
                         ' Each entry ends with vbNewLine, the separator Split uses when the list
                         ' is loaded again.
-                        Bi.TimePlanList = Bi.TimePlanList & ctl._timePlanCheckListBox.Items.Item(iTimeCount1) & vbNewLine
+                        lProfile.TimePlanList = lProfile.TimePlanList & ctl._timePlanCheckListBox.Items.Item(iTimeCount1) & vbNewLine
                     Next
                 End If
 
             End If
 
-            Bi.ExecuteNetworkConnectionActive = ctl._networkConnectionActiveCheckBox.Checked
-            Bi.ExecuteNetworkConnectionADV = ctl._networkConnectionActiveAdvCheckBox.Checked
+            lProfile.ExecuteNetworkConnectionActive = ctl._networkConnectionActiveCheckBox.Checked
+            lProfile.ExecuteNetworkConnectionADV = ctl._networkConnectionActiveAdvCheckBox.Checked
 
-            Bi.ExecuteNetworkConnectionServer = ctl._networkConnectionServerTextBox.Text
-            Bi.ExecuteNetworkConnectionServerPort = ctl._networkConnectionServerPortUpDown.Value
-            Bi.ExecuteNetworkConnectionServerPortSSL = ctl._networkConnectionServerPortSslCheckBox.Checked
+            lProfile.ExecuteNetworkConnectionServer = ctl._networkConnectionServerTextBox.Text
+            lProfile.ExecuteNetworkConnectionServerPort = ctl._networkConnectionServerPortUpDown.Value
+            lProfile.ExecuteNetworkConnectionServerPortSSL = ctl._networkConnectionServerPortSslCheckBox.Checked
 
             Dim UseSpecific As Boolean
 
@@ -299,21 +291,21 @@ Partial Public Class SchedHandler
                 ' The stored value is the combo index itself, one above the position in the
                 ' destinations list. If the list is A, B, choosing B gives SelectedIndex 2 and
                 ' stores 2. On load that number is put straight back into SelectedIndex.
-                Bi.ExecuteNetworkConnection = ComboBoxExecuteNetworkConnectionIndex + 1 ' For Logic between 'smart' numbering and Internal 'array'
+                lProfile.ExecuteNetworkConnection = ComboBoxExecuteNetworkConnectionIndex + 1 ' For Logic between 'smart' numbering and Internal 'array'
             Else
                 ' -1 stores "any connection". It must not be written into SelectedIndex on load.
-                Bi.ExecuteNetworkConnection = -1
+                lProfile.ExecuteNetworkConnection = -1
             End If
 
-            Bi.ExecuteNetworkConnectionStrict = ctl._networkConnectionSpecStrictCheckBox.Checked
-            Bi.ExecuteNetworkConnectionAlternative = ctl._networkConnectionSpecAlternativeCheckBox.Checked
-            Bi.ExecuteNetworkConnectionRoaming = ctl._networkConnectionRoamingCheckBox.Checked
-            Bi.ExecuteNetworkConnectionRefresh = ctl._networkConnectionRefreshUpDown.Value
-            Bi.ExecuteNetworkConnectionReset = ctl._networkConnectionResetCheckBox.Checked
-            Bi.ExecuteNetworkConnectionRestart = ctl._networkConnectionRestartCheckBox.Checked
-            Bi.ExecuteNetworkConnectionDoNotReset = ctl._networkConnectionDoNotResetCheckBox.Checked
+            lProfile.ExecuteNetworkConnectionStrict = ctl._networkConnectionSpecStrictCheckBox.Checked
+            lProfile.ExecuteNetworkConnectionAlternative = ctl._networkConnectionSpecAlternativeCheckBox.Checked
+            lProfile.ExecuteNetworkConnectionRoaming = ctl._networkConnectionRoamingCheckBox.Checked
+            lProfile.ExecuteNetworkConnectionRefresh = ctl._networkConnectionRefreshUpDown.Value
+            lProfile.ExecuteNetworkConnectionReset = ctl._networkConnectionResetCheckBox.Checked
+            lProfile.ExecuteNetworkConnectionRestart = ctl._networkConnectionRestartCheckBox.Checked
+            lProfile.ExecuteNetworkConnectionDoNotReset = ctl._networkConnectionDoNotResetCheckBox.Checked
 
-            Bi.ScanImapIdleActive = ctl._scanImapIdleActiveCheckBox.Checked
+            lProfile.ScanImapIdleActive = ctl._scanImapIdleActiveCheckBox.Checked
             Dim iCount As Integer
             Dim iCount1 As Integer
             Dim oItem As String
@@ -325,31 +317,31 @@ Partial Public Class SchedHandler
                 oItem = oItem & ctl._scanImapIdleListBox.Items.Item(iCount1) & vbNewLine
                 iCount1 = iCount1 + 1
             End While
-            Bi.ScanImapIdleList = oItem
+            lProfile.ScanImapIdleList = oItem
 
-            Bi.ScanImapIdleEmailEXISTSReset = ctl._imapIdleEmailExistsResetCheckBox.Checked
-            Bi.ScanImapIdleFileExistActive = ctl._imapIdleFileExistActiveCheckBox.Checked
-            Bi.ScanImapIdleFileExist = ctl._imapIdleFileExistTextBox.Text
-            Bi.ScanImapIdleFileNotExistActive = ctl._imapIdleFileNotExistActiveCheckBox.Checked
-            Bi.ScanImapIdleFileNotExist = ctl._imapIdleFileNotExistTextBox.Text
-            Bi.ScanImapIdleApplRunningActive = ctl._imapIdleApplRunningActiveCheckBox.Checked
-            Bi.ScanImapIdleApplRunning = ctl._imapIdleApplRunningTextBox.Text
-            Bi.ScanImapIdleApplNotRunningActive = ctl._imapIdleApplNotRunningActiveCheckBox.Checked
-            Bi.ScanImapIdleApplNotRunning = ctl._imapIdleApplNotRunningTextBox.Text
+            lProfile.ScanImapIdleEmailEXISTSReset = ctl._imapIdleEmailExistsResetCheckBox.Checked
+            lProfile.ScanImapIdleFileExistActive = ctl._imapIdleFileExistActiveCheckBox.Checked
+            lProfile.ScanImapIdleFileExist = ctl._imapIdleFileExistTextBox.Text
+            lProfile.ScanImapIdleFileNotExistActive = ctl._imapIdleFileNotExistActiveCheckBox.Checked
+            lProfile.ScanImapIdleFileNotExist = ctl._imapIdleFileNotExistTextBox.Text
+            lProfile.ScanImapIdleApplRunningActive = ctl._imapIdleApplRunningActiveCheckBox.Checked
+            lProfile.ScanImapIdleApplRunning = ctl._imapIdleApplRunningTextBox.Text
+            lProfile.ScanImapIdleApplNotRunningActive = ctl._imapIdleApplNotRunningActiveCheckBox.Checked
+            lProfile.ScanImapIdleApplNotRunning = ctl._imapIdleApplNotRunningTextBox.Text
 
-            Bi.ScanWheelTimeActive = ctl._scanWheelTimeActiveCheckBox.Checked
-            Bi.ScanWheelTime = ctl._scanWheelTimeUpDown.Value
-            Bi.ScanFileExistActive = ctl._scanFileExistActiveCheckBox.Checked
-            Bi.ScanFileExist = ctl._scanFileExistTextBox.Text
-            Bi.ScanFileNotExistActive = ctl._scanFileNotExistActiveCheckBox.Checked
-            Bi.ScanFileNotExist = ctl._scanFileNotExistTextBox.Text
-            Bi.ScanApplRunningActive = ctl._scanApplRunningActiveCheckBox.Checked
-            Bi.ScanApplRunning = ctl._scanApplRunningTextBox.Text
-            Bi.ScanApplNotRunningActive = ctl._scanApplNotRunningActiveCheckBox.Checked
-            Bi.ScanApplNotRunning = ctl._scanApplNotRunningTextBox.Text
+            lProfile.ScanWheelTimeActive = ctl._scanWheelTimeActiveCheckBox.Checked
+            lProfile.ScanWheelTime = ctl._scanWheelTimeUpDown.Value
+            lProfile.ScanFileExistActive = ctl._scanFileExistActiveCheckBox.Checked
+            lProfile.ScanFileExist = ctl._scanFileExistTextBox.Text
+            lProfile.ScanFileNotExistActive = ctl._scanFileNotExistActiveCheckBox.Checked
+            lProfile.ScanFileNotExist = ctl._scanFileNotExistTextBox.Text
+            lProfile.ScanApplRunningActive = ctl._scanApplRunningActiveCheckBox.Checked
+            lProfile.ScanApplRunning = ctl._scanApplRunningTextBox.Text
+            lProfile.ScanApplNotRunningActive = ctl._scanApplNotRunningActiveCheckBox.Checked
+            lProfile.ScanApplNotRunning = ctl._scanApplNotRunningTextBox.Text
 
-            Bi.ExecutePollMailboxActive = ctl._pollMailboxActiveCheckBox.Checked
-            Bi.ExecutePollMailboxWaitForAnswer = ctl._pollMailboxWaitForAnswerCheckBox.Checked
+            lProfile.ExecutePollMailboxActive = ctl._pollMailboxActiveCheckBox.Checked
+            lProfile.ExecutePollMailboxWaitForAnswer = ctl._pollMailboxWaitForAnswerCheckBox.Checked
 
             iCount = ctl._executePollMailboxesListBox.Items.Count
             iCount1 = 0
@@ -358,75 +350,74 @@ Partial Public Class SchedHandler
                 oItem = oItem & ctl._executePollMailboxesListBox.Items.Item(iCount1) & vbNewLine
                 iCount1 = iCount1 + 1
             End While
-            Bi.ExecutePollMailboxList = oItem
+            lProfile.ExecutePollMailboxList = oItem
 
 
-            Bi.ExecuteCmdActive = ctl._cmdActiveCheckBox.Checked
-            Bi.ExecuteCmd = ctl._cmdTextBox.Text
-            Bi.ExecuteCmdParameter = ctl._cmdParameterTextBox.Text
-            Bi.ExecuteCreateActive = ctl._createActiveCheckBox.Checked
-            Bi.ExecuteCreate = ctl._createTextBox.Text
-            Bi.ExecuteDeleteActive = ctl._deleteActiveCheckBox.Checked
-            Bi.ExecuteDelete = ctl._deleteTextBox.Text
-            Bi.ExecuteKillActive = ctl._killActiveCheckBox.Checked
-            Bi.ExecuteKill = ctl._killTextBox.Text
-            Bi.ExecutePlaySoundActive = ctl._playSoundActiveCheckBox.Checked
-            Bi.ExecutePlaySound = ctl._playSoundTextBox.Text
-            Bi.ExecuteSwitchActive = ctl._switchActiveCheckBox.Checked
-            Bi.ExecuteSwitchRadioActive = ctl._switchRadioActiveCheckBox.Checked
-            Bi.ExecuteSwitchRadioOn = ctl._switchRadioOnRadioButton.Checked
-            Bi.ExecuteSwitchRadioOff = ctl._switchRadioOffRadioButton.Checked
-            Bi.ExecuteSwitchRadioToggle = ctl._switchRadioToggleRadioButton.Checked
-            Bi.ExecuteSwitchGPRSActive = ctl._switchGprsActiveCheckBox.Checked
-            Bi.ExecuteSwitchGPRSOn = ctl._switchGprsOnRadioButton.Checked
-            Bi.ExecuteSwitchGPRSOff = ctl._switchGprsOffRadioButton.Checked
-            Bi.ExecuteSwitchGPRSToggle = ctl._switchGprsToggleRadioButton.Checked
-            Bi.ExecuteSwitchWlanActive = ctl._switchWlanActiveCheckBox.Checked
-            Bi.ExecuteSwitchWlanOn = ctl._switchWlanOnRadioButton.Checked
-            Bi.ExecuteSwitchWlanOff = ctl._switchWlanOffRadioButton.Checked
-            Bi.ExecuteSwitchWlanToggle = ctl._switchWlanToggleRadioButton.Checked
-            Bi.ExecuteSwitchBluetoothActive = ctl._switchBluetoothActiveCheckBox.Checked
-            Bi.ExecuteSwitchBluetoothOn = ctl._switchBluetoothOnRadioButton.Checked
-            Bi.ExecuteSwitchBluetoothOff = ctl._switchBluetoothOffRadioButton.Checked
-            Bi.ExecuteSwitchBluetoothToggle = ctl._switchBluetoothToggleRadioButton.Checked
+            lProfile.ExecuteCmdActive = ctl._cmdActiveCheckBox.Checked
+            lProfile.ExecuteCmd = ctl._cmdTextBox.Text
+            lProfile.ExecuteCmdParameter = ctl._cmdParameterTextBox.Text
+            lProfile.ExecuteCreateActive = ctl._createActiveCheckBox.Checked
+            lProfile.ExecuteCreate = ctl._createTextBox.Text
+            lProfile.ExecuteDeleteActive = ctl._deleteActiveCheckBox.Checked
+            lProfile.ExecuteDelete = ctl._deleteTextBox.Text
+            lProfile.ExecuteKillActive = ctl._killActiveCheckBox.Checked
+            lProfile.ExecuteKill = ctl._killTextBox.Text
+            lProfile.ExecutePlaySoundActive = ctl._playSoundActiveCheckBox.Checked
+            lProfile.ExecutePlaySound = ctl._playSoundTextBox.Text
+            lProfile.ExecuteSwitchActive = ctl._switchActiveCheckBox.Checked
+            lProfile.ExecuteSwitchRadioActive = ctl._switchRadioActiveCheckBox.Checked
+            lProfile.ExecuteSwitchRadioOn = ctl._switchRadioOnRadioButton.Checked
+            lProfile.ExecuteSwitchRadioOff = ctl._switchRadioOffRadioButton.Checked
+            lProfile.ExecuteSwitchRadioToggle = ctl._switchRadioToggleRadioButton.Checked
+            lProfile.ExecuteSwitchGPRSActive = ctl._switchGprsActiveCheckBox.Checked
+            lProfile.ExecuteSwitchGPRSOn = ctl._switchGprsOnRadioButton.Checked
+            lProfile.ExecuteSwitchGPRSOff = ctl._switchGprsOffRadioButton.Checked
+            lProfile.ExecuteSwitchGPRSToggle = ctl._switchGprsToggleRadioButton.Checked
+            lProfile.ExecuteSwitchWlanActive = ctl._switchWlanActiveCheckBox.Checked
+            lProfile.ExecuteSwitchWlanOn = ctl._switchWlanOnRadioButton.Checked
+            lProfile.ExecuteSwitchWlanOff = ctl._switchWlanOffRadioButton.Checked
+            lProfile.ExecuteSwitchWlanToggle = ctl._switchWlanToggleRadioButton.Checked
+            lProfile.ExecuteSwitchBluetoothActive = ctl._switchBluetoothActiveCheckBox.Checked
+            lProfile.ExecuteSwitchBluetoothOn = ctl._switchBluetoothOnRadioButton.Checked
+            lProfile.ExecuteSwitchBluetoothOff = ctl._switchBluetoothOffRadioButton.Checked
+            lProfile.ExecuteSwitchBluetoothToggle = ctl._switchBluetoothToggleRadioButton.Checked
 
-            Bi.ExecuteSwitchBluetoothActiveAlt = ctl._switchBluetoothActiveAltCheckBox.Checked
-            Bi.ExecuteSwitchBluetoothOnAlt = ctl._switchBluetoothOnAltRadioButton.Checked
-            Bi.ExecuteSwitchBluetoothOffAlt = ctl._switchBluetoothOffAltRadioButton.Checked
-            Bi.ExecuteSwitchBluetoothToggleAlt = ctl._switchBluetoothToggleAltRadioButton.Checked
+            lProfile.ExecuteSwitchBluetoothActiveAlt = ctl._switchBluetoothActiveAltCheckBox.Checked
+            lProfile.ExecuteSwitchBluetoothOnAlt = ctl._switchBluetoothOnAltRadioButton.Checked
+            lProfile.ExecuteSwitchBluetoothOffAlt = ctl._switchBluetoothOffAltRadioButton.Checked
+            lProfile.ExecuteSwitchBluetoothToggleAlt = ctl._switchBluetoothToggleAltRadioButton.Checked
 
-            Bi.ExecuteRegKeyGPRSActive = ctl._regKeyGprsActiveCheckBox.Checked
-            Bi.ExecuteRegKeyGPRSAlwaysOn = ctl._regKeyGprsAlwaysOnCheckBox.Checked
-            Bi.ExecuteRegKeyGPRSIdleTime = ctl._regKeyGprsIdleTimeUpDown.Value
-            Bi.ExecutePowerWakeupActive = ctl._powerWakeupActiveCheckBox.Checked
-            Bi.ExecutePowerSleepActive = ctl._powerSleepActiveCheckBox.Checked
-            Bi.ExecutePowerSleepTime = ctl._powerSleepTimeUpDown.Value
-            Bi.ExecutePowerSleepAlter = ctl._powerSleepAlterCheckBox.Checked
+            lProfile.ExecuteRegKeyGPRSActive = ctl._regKeyGprsActiveCheckBox.Checked
+            lProfile.ExecuteRegKeyGPRSAlwaysOn = ctl._regKeyGprsAlwaysOnCheckBox.Checked
+            lProfile.ExecuteRegKeyGPRSIdleTime = ctl._regKeyGprsIdleTimeUpDown.Value
+            lProfile.ExecutePowerWakeupActive = ctl._powerWakeupActiveCheckBox.Checked
+            lProfile.ExecutePowerSleepActive = ctl._powerSleepActiveCheckBox.Checked
+            lProfile.ExecutePowerSleepTime = ctl._powerSleepTimeUpDown.Value
+            lProfile.ExecutePowerSleepAlter = ctl._powerSleepAlterCheckBox.Checked
 
 
             If Len(" " & pSchedulerName) > 1 Then
                 ' When editing, the old entry is removed first, so a renamed profile does not
                 ' leave its old name behind. When copying, the source entry stays and the copy is
                 ' added under the new name.
-                If Not CopyIt And A01_Settings.SettingsScheduler.ContainsKey(pSchedulerName) Then
-                    A01_Settings.SettingsScheduler.Remove(pSchedulerName)
+                If Not CopyIt And lSettings.SettingsScheduler.ContainsKey(pSchedulerName) Then
+                    lSettings.SettingsScheduler.Remove(pSchedulerName)
                 End If
             End If
 
             ' The profile is keyed by the name typed in the dialog, not by pSchedulerName. A profile
             ' already stored under that name is replaced, so the edited one is never lost.
-            A01_Settings.SettingsScheduler(Bi.SchedulerServiceName) = Bi
+            lSettings.SettingsScheduler(lProfile.SchedulerServiceName) = lProfile
 
-            A01_Settings.Save()
+            lSettings.Save()
         Else
             ' A Nothing name tells the caller nothing was saved. The collection is left untouched.
-            Bi.SchedulerServiceName = Nothing
+            lProfile.SchedulerServiceName = Nothing
         End If
 
         ctl.Dispose()
-        Return Bi
+        Return lProfile
 
-        ' Error handlingblock_Errorex
 Errorex:
         ' Reached only on error, because the normal path returns just above. Resume Next continues
         ' after the statement that failed. An error while storing the profile still lets Save run.

@@ -86,21 +86,21 @@ Partial Public Class SchedHandler
         Dim lSettings As New AppSettingsCollection
         Dim ctl As New SettingsMailbox
         If pMailboxName IsNot Nothing AndAlso lSettings.SettingsMailbox.ContainsKey(pMailboxName) Then
-            Dim Ai As AppSettingsMailbox = lSettings.SettingsMailbox(pMailboxName)
-            ctl.ChkBoxActiveIdle.Checked = Ai.MailboxActiveIdle
-            ctl.TbBoxName.Text = Ai.MailboxName
-            ctl.TbUserName.Text = Ai.UserName
-            ctl.TbPassword.Text = Ai.Password
-            ctl.ChkSaveSettings.Checked = Ai.SaveSettings
-            ctl.TbServer.Text = Ai.Server
-            ctl.NudPort.Value = Ai.Port
-            ctl.ChkSsl.Checked = Ai.PortSSL
-            ctl.ChkBoxActiveIdleAdv.Checked = Ai.MailboxActiveIdleAdv
-            ctl.TbBoxFolder.Text = Ai.MailboxFolder
-            ctl.NudRefreshSocketReset.Value = Ai.RefreshSocketReset
-            ctl.NudRefreshSocketRead.Value = Ai.RefreshSocketRead
-            ctl.ChkRefreshSocketReadPowersaving.Checked = Ai.RefreshSocketReadPowersaving
-            ctl.ChkRefreshSocketReadPowersavingAlter.Checked = Ai.RefreshSocketReadPowersavingAlter
+            Dim lStored As AppSettingsMailbox = lSettings.SettingsMailbox(pMailboxName)
+            ctl.ChkBoxActiveIdle.Checked = lStored.MailboxActiveIdle
+            ctl.TbBoxName.Text = lStored.MailboxName
+            ctl.TbUserName.Text = lStored.UserName
+            ctl.TbPassword.Text = lStored.Password
+            ctl.ChkSaveSettings.Checked = lStored.SaveSettings
+            ctl.TbServer.Text = lStored.Server
+            ctl.NudPort.Value = lStored.Port
+            ctl.ChkSsl.Checked = lStored.PortSSL
+            ctl.ChkBoxActiveIdleAdv.Checked = lStored.MailboxActiveIdleAdv
+            ctl.TbBoxFolder.Text = lStored.MailboxFolder
+            ctl.NudRefreshSocketReset.Value = lStored.RefreshSocketReset
+            ctl.NudRefreshSocketRead.Value = lStored.RefreshSocketRead
+            ctl.ChkRefreshSocketReadPowersaving.Checked = lStored.RefreshSocketReadPowersaving
+            ctl.ChkRefreshSocketReadPowersavingAlter.Checked = lStored.RefreshSocketReadPowersavingAlter
         End If
         ctl.ShowDialog()
         If Not ctl.Pressed_Cancel_Mailbox Then StoreSettingsMailbox(ctl, pMailboxName)
@@ -112,23 +112,23 @@ Partial Public Class SchedHandler
     ''' </summary>
     Public Sub StoreSettingsMailbox(ByVal ctl As SettingsMailbox, ByVal pMailboxName As String)
         Dim lSettings As New AppSettingsCollection
-        Dim Bi As New AppSettingsMailbox
-        Bi.MailboxActiveIdle = ctl.ChkBoxActiveIdle.Checked
-        Bi.MailboxName = ctl.TbBoxName.Text
-        Bi.UserName = ctl.TbUserName.Text
-        Bi.Password = ctl.TbPassword.Text
-        Bi.SaveSettings = ctl.ChkSaveSettings.Checked
-        Bi.Server = ctl.TbServer.Text
-        Bi.Port = ctl.NudPort.Value
-        Bi.PortSSL = ctl.ChkSsl.Checked
-        Bi.MailboxActiveIdleAdv = ctl.ChkBoxActiveIdleAdv.Checked
-        Bi.MailboxFolder = ctl.TbBoxFolder.Text
-        Bi.RefreshSocketReset = ctl.NudRefreshSocketReset.Value
-        Bi.RefreshSocketRead = ctl.NudRefreshSocketRead.Value
-        Bi.RefreshSocketReadPowersaving = ctl.ChkRefreshSocketReadPowersaving.Checked
-        Bi.RefreshSocketReadPowersavingAlter = ctl.ChkRefreshSocketReadPowersavingAlter.Checked
+        Dim lMailbox As New AppSettingsMailbox
+        lMailbox.MailboxActiveIdle = ctl.ChkBoxActiveIdle.Checked
+        lMailbox.MailboxName = ctl.TbBoxName.Text
+        lMailbox.UserName = ctl.TbUserName.Text
+        lMailbox.Password = ctl.TbPassword.Text
+        lMailbox.SaveSettings = ctl.ChkSaveSettings.Checked
+        lMailbox.Server = ctl.TbServer.Text
+        lMailbox.Port = ctl.NudPort.Value
+        lMailbox.PortSSL = ctl.ChkSsl.Checked
+        lMailbox.MailboxActiveIdleAdv = ctl.ChkBoxActiveIdleAdv.Checked
+        lMailbox.MailboxFolder = ctl.TbBoxFolder.Text
+        lMailbox.RefreshSocketReset = ctl.NudRefreshSocketReset.Value
+        lMailbox.RefreshSocketRead = ctl.NudRefreshSocketRead.Value
+        lMailbox.RefreshSocketReadPowersaving = ctl.ChkRefreshSocketReadPowersaving.Checked
+        lMailbox.RefreshSocketReadPowersavingAlter = ctl.ChkRefreshSocketReadPowersavingAlter.Checked
         If pMailboxName IsNot Nothing Then lSettings.SettingsMailbox.Remove(pMailboxName)
-        lSettings.SettingsMailbox(Bi.MailboxName) = Bi
+        lSettings.SettingsMailbox(lMailbox.MailboxName) = lMailbox
         lSettings.Save()
         FillLists(lSettings)
     End Sub

@@ -226,7 +226,6 @@ Partial Public Class SchedHandler
 
     Public gotnewitem As Boolean
 
-    Private _pendingMessage As String
     ''' <summary>
     ''' -1 is the Windows Forms ListBox value for "no item selected". Keep that convention if this
     ''' is compared with or copied from a SelectedIndex.
