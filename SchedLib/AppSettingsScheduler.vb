@@ -514,8 +514,8 @@ Public Class AppSettingsScheduler
         Exit Sub
 ErrorHandler:
         ' A Dim without an initializer is not reset when execution passes it again. Each later
-        ' error that returns here finds lMessageShown still True, so the message box appears at most
-        ' once per Load call while every failure is still traced. Each new call starts with
+        ' error that returns here finds lMessageShown still True, so the message box appears at
+        ' most once per Load call while every failure is still traced. Each new call starts with
         ' lMessageShown False.
         Dim lMessageShown As Boolean
         If Not lMessageShown Then
